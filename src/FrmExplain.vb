@@ -1,0 +1,17 @@
+Public Class FrmExplain
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' Give control back to the main window, then release this dialog.
+        FrmMain.DefInstance.Enabled = True
+        Me.Dispose()
+    End Sub
+End Class

@@ -1,0 +1,3 @@
+Partial Public Class FrmMIDA
+	Inherits System.Windows.Forms.Form
+End Class
