@@ -140,14 +140,14 @@ Partial Public Class FrmIDA
                     ' must stay in step.
                     WallCount = 0
                     For IDAcount = 1 To k
-                        WallCount = WallCount + HouseRecord(modelNo - 1).WallNo(IDAcount)
+                        WallCount = WallCount + HouseRecord(modelNo - 1).get_WallNo(IDAcount)
                     Next IDAcount
                     ' A model with no walls gives an upper bound of -1, which ReDim turns into an
                     ' empty first dimension.
                     ReDim LMaxX(WallCount - 1, TotalNo - 1), LMaxF(WallCount - 1, TotalNo - 1)
                     HoldCount = 0
                     For IDAcount = 1 To k
-                        HoldCount = HoldCount + HouseRecord(modelNo - 1).HoldNo(IDAcount)
+                        HoldCount = HoldCount + HouseRecord(modelNo - 1).get_HoldNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxXH(HoldCount - 1, TotalNo - 1), LMaxFH(HoldCount - 1, TotalNo - 1)
                     ' FPSno is set only under FPSenable and is only read under the same flag in
@@ -161,12 +161,12 @@ Partial Public Class FrmIDA
                     ReDim GMaxAv(6 * k - 1, TotalNo - 1)
                     WallCount = 0
                     For IDAcount = 1 To k
-                        WallCount = WallCount + HouseRecord(modelNo - 1).WallNo(IDAcount)
+                        WallCount = WallCount + HouseRecord(modelNo - 1).get_WallNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxX(WallCount - 1, TotalNo - 1), LMaxF(WallCount - 1, TotalNo - 1)
                     HoldCount = 0
                     For IDAcount = 1 To k
-                        HoldCount = HoldCount + HouseRecord(modelNo - 1).HoldNo(IDAcount)
+                        HoldCount = HoldCount + HouseRecord(modelNo - 1).get_HoldNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxXH(HoldCount - 1, TotalNo - 1), LMaxFH(HoldCount - 1, TotalNo - 1)
                 End If
@@ -182,7 +182,7 @@ Partial Public Class FrmIDA
                 ReDim GMaxAv(3 * k - 1, TotalNo - 1)
                 WallCount = 0
                 For IDAcount = 1 To k
-                    WallCount = WallCount + HouseRecord(modelNo - 1).WallNo(IDAcount)
+                    WallCount = WallCount + HouseRecord(modelNo - 1).get_WallNo(IDAcount)
                 Next IDAcount
                 ReDim LMaxX(WallCount - 1, TotalNo - 1), LMaxF(WallCount - 1, TotalNo - 1)
             Case 2
@@ -205,12 +205,12 @@ Partial Public Class FrmIDA
                     ReDim GMaxAv(stDof * (k + 1) - 1, TotalNo - 1)
                     WallCount = 0
                     For IDAcount = 1 To k
-                        WallCount = WallCount + HouseRecord(modelNo - 1).WallNo(IDAcount)
+                        WallCount = WallCount + HouseRecord(modelNo - 1).get_WallNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxX(WallCount - 1, TotalNo - 1), LMaxF(WallCount - 1, TotalNo - 1)
                     HoldCount = 0
                     For IDAcount = 1 To k
-                        HoldCount = HoldCount + HouseRecord(modelNo - 1).HoldNo(IDAcount)
+                        HoldCount = HoldCount + HouseRecord(modelNo - 1).get_HoldNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxXH(HoldCount - 1, TotalNo - 1), LMaxFH(HoldCount - 1, TotalNo - 1)
                     FPSno = HouseRecord(modelNo - 1).FPSnumber
@@ -222,12 +222,12 @@ Partial Public Class FrmIDA
                     ReDim GMaxAv(stDof * k - 1, TotalNo - 1)
                     WallCount = 0
                     For IDAcount = 1 To k
-                        WallCount = WallCount + HouseRecord(modelNo - 1).WallNo(IDAcount)
+                        WallCount = WallCount + HouseRecord(modelNo - 1).get_WallNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxX(WallCount - 1, TotalNo - 1), LMaxF(WallCount - 1, TotalNo - 1)
                     HoldCount = 0
                     For IDAcount = 1 To k
-                        HoldCount = HoldCount + HouseRecord(modelNo - 1).HoldNo(IDAcount)
+                        HoldCount = HoldCount + HouseRecord(modelNo - 1).get_HoldNo(IDAcount)
                     Next IDAcount
                     ReDim LMaxXH(HoldCount - 1, TotalNo - 1), LMaxFH(HoldCount - 1, TotalNo - 1)
                 End If
@@ -315,14 +315,14 @@ Partial Public Class FrmIDA
                             ' hold-downs, so only storeys 1..k add wall and hold rows.
                             If i <= k Then 'exclude the basement
                                 'get wall max
-                                WallCount = HouseRecord(modelNo - 1).WallNo(i)
+                                WallCount = HouseRecord(modelNo - 1).get_WallNo(i)
                                 For j = 1 To WallCount
                                     LMaxX(WallIndex, IDAcount - 1) = mymodel0.GetWallMaxX(i, j)
                                     LMaxF(WallIndex, IDAcount - 1) = mymodel0.GetWallMaxF(i, j)
                                     WallIndex += 1
                                 Next j
                                 'get hold max
-                                HoldCount = HouseRecord(modelNo - 1).HoldNo(i)
+                                HoldCount = HouseRecord(modelNo - 1).get_HoldNo(i)
                                 For j = 1 To HoldCount
                                     LMaxXH(HoldIndex, IDAcount - 1) = mymodel0.GetHoldMaxX(i, j)
                                     LMaxFH(HoldIndex, IDAcount - 1) = mymodel0.GetHoldMaxF(i, j)
@@ -348,14 +348,14 @@ Partial Public Class FrmIDA
                                 GMaxAv((i - 1) * 6 + j, IDAcount - 1) = mymodel0.GetGlobalAverageMaxA((i - 1) * 6 + j)
                             Next j
                             'get wall max
-                            WallCount = HouseRecord(modelNo - 1).WallNo(i)
+                            WallCount = HouseRecord(modelNo - 1).get_WallNo(i)
                             For j = 1 To WallCount
                                 LMaxX(WallIndex, IDAcount - 1) = mymodel0.GetWallMaxX(i, j)
                                 LMaxF(WallIndex, IDAcount - 1) = mymodel0.GetWallMaxF(i, j)
                                 WallIndex += 1
                             Next j
                             'get hold max
-                            HoldCount = HouseRecord(modelNo - 1).HoldNo(i)
+                            HoldCount = HouseRecord(modelNo - 1).get_HoldNo(i)
                             For j = 1 To HoldCount
                                 LMaxXH(HoldIndex, IDAcount - 1) = mymodel0.GetHoldMaxX(i, j)
                                 LMaxFH(HoldIndex, IDAcount - 1) = mymodel0.GetHoldMaxF(i, j)
@@ -391,7 +391,7 @@ Partial Public Class FrmIDA
                         GMaxAv(k + i - 1, IDAcount - 1) = mymodel1.GetGlobalAverageMaxA(k + i - 1)
                         GMaxAv(2 * k + i - 1, IDAcount - 1) = mymodel1.GetGlobalAverageMaxA(2 * k + i - 1)
                         'get wall forces and disp
-                        WallCount = HouseRecord(modelNo - 1).WallNo(i)
+                        WallCount = HouseRecord(modelNo - 1).get_WallNo(i)
                         For j = 1 To WallCount
                             LMaxX(WallIndex, IDAcount - 1) = mymodel1.GetWallMaxX(i, j)
                             LMaxF(WallIndex, IDAcount - 1) = mymodel1.GetWallMaxF(i, j)
@@ -443,14 +443,14 @@ Partial Public Class FrmIDA
                             Next j
                             If i <= k Then 'exclude the basement
                                 'get wall max
-                                WallCount = HouseRecord(modelNo - 1).WallNo(i)
+                                WallCount = HouseRecord(modelNo - 1).get_WallNo(i)
                                 For j = 1 To WallCount
                                     LMaxX(WallIndex, IDAcount - 1) = mymodel3.GetWallMaxX(i, j)
                                     LMaxF(WallIndex, IDAcount - 1) = mymodel3.GetWallMaxF(i, j)
                                     WallIndex += 1
                                 Next j
                                 'get hold max
-                                HoldCount = HouseRecord(modelNo - 1).HoldNo(i)
+                                HoldCount = HouseRecord(modelNo - 1).get_HoldNo(i)
                                 For j = 1 To HoldCount
                                     LMaxXH(HoldIndex, IDAcount - 1) = mymodel3.GetHoldMaxX(i, j)
                                     LMaxFH(HoldIndex, IDAcount - 1) = mymodel3.GetHoldMaxF(i, j)
@@ -475,14 +475,14 @@ Partial Public Class FrmIDA
                                 GMaxAv((i - 1) * stDof + j, IDAcount - 1) = mymodel3.GetGlobalAverageMaxA((i - 1) * stDof + j)
                             Next j
                             'get wall max
-                            WallCount = HouseRecord(modelNo - 1).WallNo(i)
+                            WallCount = HouseRecord(modelNo - 1).get_WallNo(i)
                             For j = 1 To WallCount
                                 LMaxX(WallIndex, IDAcount - 1) = mymodel3.GetWallMaxX(i, j)
                                 LMaxF(WallIndex, IDAcount - 1) = mymodel3.GetWallMaxF(i, j)
                                 WallIndex += 1
                             Next j
                             'get hold max
-                            HoldCount = HouseRecord(modelNo - 1).HoldNo(i)
+                            HoldCount = HouseRecord(modelNo - 1).get_HoldNo(i)
                             For j = 1 To HoldCount
                                 LMaxXH(HoldIndex, IDAcount - 1) = mymodel3.GetHoldMaxX(i, j)
                                 LMaxFH(HoldIndex, IDAcount - 1) = mymodel3.GetHoldMaxF(i, j)

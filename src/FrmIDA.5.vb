@@ -25,7 +25,7 @@ Partial Public Class FrmIDA
         k = 0
         ' Adds the wall counts of all lower stories; for story 1 this adds nothing.
         For j = 1 To st - 1
-            k = k + Myhouse.WallNo(j)
+            k = k + Myhouse.get_WallNo(j)
         Next j
         ' Result is zero-based: with 4 walls on story 1, story 2 wall 3 gives 4 + 3 - 1 = 6.
         IndexCompact = k + w - 1

@@ -153,7 +153,7 @@ Public Class FrmMain
             modelname(i - 1).Tag(2) = 0
 
             ReDim storyname(i - 1)(HouseRecord(i - 1).story - 1)
-            ReDim wallname(i - 1)(HouseRecord(i - 1).story - 1)()
+            wallname(i - 1) = New TreeNode(HouseRecord(i - 1).story - 1)() {}
             For j = 1 To HouseRecord(i - 1).story
                 storyname(i - 1)(j - 1) = modelname(i - 1).Nodes.Add("Story" & j)
                 storyname(i - 1)(j - 1).Tag = New Object(2) {}
@@ -163,9 +163,9 @@ Public Class FrmMain
 
                 ' WallNo is indexed by story number starting at 1, while the node arrays start at
                 ' 0.
-                ReDim wallname(i - 1)(j - 1)(HouseRecord(i - 1).WallNo(j) - 1)
+                ReDim wallname(i - 1)(j - 1)(HouseRecord(i - 1).get_WallNo(j) - 1)
                 Dim wl As Integer
-                For wl = 1 To HouseRecord(i - 1).WallNo(j)
+                For wl = 1 To HouseRecord(i - 1).get_WallNo(j)
                     wallname(i - 1)(j - 1)(wl - 1) = storyname(i - 1)(j - 1).Nodes.Add("Wall" & wl)
                     wallname(i - 1)(j - 1)(wl - 1).Tag = New Object(2) {}
                     wallname(i - 1)(j - 1)(wl - 1).Tag(0) = i

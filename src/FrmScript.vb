@@ -225,7 +225,7 @@ Public Class FrmScript
                                 ' indexed by story from 1.
                                 wn = 0
                                 For o = 1 To stories
-                                    wn = wn + s(k - 1).WallNo(o)
+                                    wn = wn + s(k - 1).get_WallNo(o)
                                 Next
                                 ReDim pzrRX(k - 1)(n - 1)(wn - 1, pgano - 1)
                                 ReDim pzrRF(k - 1)(n - 1)(wn - 1, pgano - 1)
@@ -293,7 +293,7 @@ Public Class FrmScript
                                         pzrF(k - 1)(n - 1)(p - 1, o - 1) = TP(k - 1).GetGlobalMaxF(p - 1)
                                         pzrF(k - 1)(n - 1)(stories + p - 1, o - 1) = TP(k - 1).GetGlobalMaxF(stories + p - 1)
                                         pzrF(k - 1)(n - 1)(2 * stories + p - 1, o - 1) = TP(k - 1).GetGlobalMaxF(2 * stories + p - 1)
-                                        wn = s(k - 1).WallNo(p)
+                                        wn = s(k - 1).get_WallNo(p)
                                         For m = 1 To wn
                                             Dim idx As Integer
                                             ' The wall is stored at its position in the flattened
@@ -415,7 +415,7 @@ Public Class FrmScript
                             outputwriter.WriteLine("The structure: " & structurename(i - 1) & "------------------------")
                             stories = s(i - 1).story
                             For j = 1 To stories
-                                wn = s(i - 1).WallNo(j)
+                                wn = s(i - 1).get_WallNo(j)
                                 For k = 1 To wn
                                     ' p is reused here as the flattened wall index from
                                     ' IndexCompact.
@@ -600,7 +600,7 @@ Public Class FrmScript
         Dim Idx, i As Integer
         Idx = 0
         For i = 1 To st - 1
-            Idx = Idx + Myhouse.WallNo(i)
+            Idx = Idx + Myhouse.get_WallNo(i)
         Next
         IndexCompact = Idx + w - 1
     End Function

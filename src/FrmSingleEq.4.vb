@@ -498,14 +498,14 @@ Partial Public Class FrmSingleEq
                         ComboBoxWallH.Items.Clear()
                         Dim i As Integer
                         ' WallNo and HoldNo are indexed by the one-based story number.
-                        numWall = HouseRecord(modelNo - 1).WallNo(st)
+                        numWall = HouseRecord(modelNo - 1).get_WallNo(st)
                         For i = 1 To numWall
                             ComboBoxWallH.Items.Add(CStr(i))
                         Next
                     Case 2
                         ComboBoxWallH.Items.Clear()
                         Dim i As Integer
-                        numHold = HouseRecord(modelNo - 1).HoldNo(st)
+                        numHold = HouseRecord(modelNo - 1).get_HoldNo(st)
                         For i = 1 To numHold
                             ComboBoxWallH.Items.Add(CStr(i))
                         Next
@@ -522,7 +522,7 @@ Partial Public Class FrmSingleEq
             Case 1
                 ComboBoxWallH.Items.Clear()
                 Dim i As Integer
-                numWall = HouseRecord(modelNo - 1).WallNo(st)
+                numWall = HouseRecord(modelNo - 1).get_WallNo(st)
                 For i = 1 To numWall
                     ComboBoxWallH.Items.Add(CStr(i))
                 Next
@@ -538,14 +538,14 @@ Partial Public Class FrmSingleEq
                     Case 1
                         ComboBoxWallH.Items.Clear()
                         Dim i As Integer
-                        numWall = HouseRecord(modelNo - 1).WallNo(st)
+                        numWall = HouseRecord(modelNo - 1).get_WallNo(st)
                         For i = 1 To numWall
                             ComboBoxWallH.Items.Add(CStr(i))
                         Next
                     Case 2
                         ComboBoxWallH.Items.Clear()
                         Dim i As Integer
-                        numHold = HouseRecord(modelNo - 1).HoldNo(st)
+                        numHold = HouseRecord(modelNo - 1).get_HoldNo(st)
                         For i = 1 To numHold
                             ComboBoxWallH.Items.Add(CStr(i))
                         Next

@@ -227,6 +227,10 @@ Partial Public Class FrmStory
                         HouseRecord(ModelNo - 1).AddStConcMass(Story, Cmass(i - 1))
                     Next
             End Select
+            ' The analyses read the story's area, centroid and centre of mass: recompute them.
+            Dim edited As house = If(ModelNo = -1, tempHouse, HouseRecord(ModelNo - 1))
+            edited.UpdateArea()
+            edited.UpdateCent()
         End If
         ' The dialog closes only after a successful save. Any error exits earlier and keeps it
         ' open.
@@ -374,7 +378,7 @@ Partial Public Class FrmStory
             Dim WallNo As Integer, d As Integer, l As Single, wx As Single, wy As Single
             Select Case ModelNo
                 Case -1
-                    WallNo = tempHouse.WallNo(Story)
+                    WallNo = tempHouse.get_WallNo(Story)
                     For i = 1 To WallNo
                         d = tempHouse.getwalldirection(Story, i)
                         If d > 0 Then
@@ -396,7 +400,7 @@ Partial Public Class FrmStory
                         End If
                     Next
                 Case Else
-                    WallNo = HouseRecord(ModelNo - 1).WallNo(Story)
+                    WallNo = HouseRecord(ModelNo - 1).get_WallNo(Story)
                     For i = 1 To WallNo
                         d = HouseRecord(ModelNo - 1).getwalldirection(Story, i)
                         If d > 0 Then

@@ -317,6 +317,8 @@ Public Class FrmWall
                     HouseRecord(Nom - 1).assignwallKu(st, wall, Wku)
 
             End Select
+            ' The centre of mass follows the wall's new mass and location.
+            If Nom = -1 Then tempHouse.UpdateCent() Else HouseRecord(Nom - 1).UpdateCent()
         Else
             ' A storey uses only mass, type, parameters and Ku. Location, rotational mass and wall
             ' size are not read.

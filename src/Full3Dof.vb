@@ -62,8 +62,8 @@ Friend Class Full3Dof
         T3W = 0
         T4W = 0
         For ii = 1 To st
-            allW = allW + MyHouse.WallNo(ii)
-            For i = 1 To MyHouse.WallNo(ii)
+            allW = allW + MyHouse.get_WallNo(ii)
+            For i = 1 To MyHouse.get_WallNo(ii)
                 wtype = MyHouse.getwalltype(ii, i)
                 Select Case wtype
                     Case 1
@@ -122,7 +122,7 @@ Friend Class Full3Dof
         Dim t4n As Integer = 0
         Dim iSt, iW, ii As Integer
         For iSt = 1 To st
-            wno = MyHouse.WallNo(iSt)
+            wno = MyHouse.get_WallNo(iSt)
             For iW = 1 To wno
                 etype = MyHouse.getwalltype(iSt, iW)
                 indx = IndexCompact(iSt, iW)
@@ -188,7 +188,7 @@ Friend Class Full3Dof
         Dim i, lenf As Integer
         lenf = 0
         For i = 1 To st - 1
-            lenf = lenf + MyHouse.WallNo(i)
+            lenf = lenf + MyHouse.get_WallNo(i)
         Next
         IndexCompact = lenf + w - 1
     End Function
@@ -214,14 +214,14 @@ Friend Class Full3Dof
         ReDim Jml(CInt(st - 1))
         ReDim Jmd(CInt(st - 1))
         For ii = 1 To st
-            wcox = MyHouse.cordX(ii)
-            wcoy = MyHouse.cordY(ii)
+            wcox = MyHouse.get_CordX(ii)
+            wcoy = MyHouse.get_CordY(ii)
             CMwml(ii - 1) = 0
             CMwmd(ii - 1) = 0
             Jm(ii - 1) = 0
             Jml(ii - 1) = 0
             Jmd(ii - 1) = 0
-            wNo = MyHouse.WallNo(ii)
+            wNo = MyHouse.get_WallNo(ii)
             ReDim wlocx(CInt(wNo - 1)), wlocy(CInt(wNo - 1)), wmass(CInt(wNo - 1)), wRotMass(CInt(wNo - 1))
             For i = 1 To wNo
                 wlocx(i - 1) = MyHouse.getwalllocx(ii, i)
@@ -303,19 +303,19 @@ Friend Class Full3Dof
             Dim wNo0, wno1 As Integer
             Dim wlocx0() As Single, wlocy0() As Single, wlocx1() As Single, wlocy1() As Single
             Dim lndx() As Single, ndy() As Single
-            wNo0 = MyHouse.WallNo(ii)
-            wno1 = MyHouse.WallNo(ii + 1)
+            wNo0 = MyHouse.get_WallNo(ii)
+            wno1 = MyHouse.get_WallNo(ii + 1)
             ReDim wlocx0(CInt(wNo0 - 1)), wlocy0(CInt(wNo0 - 1))
             ReDim wlocx1(CInt(wno1 - 1)), wlocy1(CInt(wno1 - 1)), lndx(CInt(wno1 - 1)), ndy(CInt(wno1 - 1))
             For i = 1 To wNo0
-                wlocx0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.cordX(ii)
-                wlocy0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.cordY(ii)
+                wlocx0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.get_CordX(ii)
+                wlocy0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.get_CordY(ii)
             Next
             For i = 1 To wno1
-                wlocx1(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.cordX(ii)
-                wlocy1(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.cordY(ii)
-                lndx(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.cordX(ii + 1)
-                ndy(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.cordY(ii + 1)
+                wlocx1(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.get_CordX(ii)
+                wlocy1(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.get_CordY(ii)
+                lndx(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.get_CordX(ii + 1)
+                ndy(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.get_CordY(ii + 1)
             Next
             Dim kiL() As Single, kiR() As Single
             ReDim kiL(CInt(wNo0 - 1)), kiR(CInt(wno1 - 1))
@@ -358,11 +358,11 @@ Friend Class Full3Dof
         ii = st
         Dim tms0 As Integer
         Dim wlocxs0() As Single, wlocys0() As Single, kisL() As Single
-        tms0 = MyHouse.WallNo(ii)
+        tms0 = MyHouse.get_WallNo(ii)
         ReDim wlocxs0(CInt(tms0 - 1)), wlocys0(CInt(tms0 - 1)), kisL(CInt(tms0 - 1))
         For i = 1 To tms0
-            wlocxs0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.cordX(ii)
-            wlocys0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.cordY(ii)
+            wlocxs0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.get_CordX(ii)
+            wlocys0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.get_CordY(ii)
         Next
         For i = 1 To tms0
             indx = IndexCompact(ii, i)
@@ -473,17 +473,17 @@ Friend Class Full3Dof
         ReDim TMP(CInt(3 * st - 1), 0)
         nw0 = Element(1).GetNf
         For i = 1 To st - 1
-            wNo0 = MyHouse.WallNo(i)
-            wno1 = MyHouse.WallNo(i + 1)
+            wNo0 = MyHouse.get_WallNo(i)
+            wno1 = MyHouse.get_WallNo(i + 1)
             ReDim wlocx0(CInt(wNo0 - 1)), wlocy0(CInt(wNo0 - 1))
             ReDim wlocx1(CInt(wno1 - 1)), wlocy1(CInt(wno1 - 1))
             For ii = 1 To wNo0
-                wlocx0(ii - 1) = MyHouse.getwalllocx(i, ii) - MyHouse.cordX(i)
-                wlocy0(ii - 1) = MyHouse.getwalllocy(i, ii) - MyHouse.cordY(i)
+                wlocx0(ii - 1) = MyHouse.getwalllocx(i, ii) - MyHouse.get_CordX(i)
+                wlocy0(ii - 1) = MyHouse.getwalllocy(i, ii) - MyHouse.get_CordY(i)
             Next
             For ii = 1 To wno1
-                wlocx1(ii - 1) = MyHouse.getwalllocx(i + 1, ii) - MyHouse.cordX(i)
-                wlocy1(ii - 1) = MyHouse.getwalllocy(i + 1, ii) - MyHouse.cordY(i)
+                wlocx1(ii - 1) = MyHouse.getwalllocx(i + 1, ii) - MyHouse.get_CordX(i)
+                wlocy1(ii - 1) = MyHouse.getwalllocy(i + 1, ii) - MyHouse.get_CordY(i)
             Next
             fx = 0.0
             fy = 0.0
@@ -515,11 +515,11 @@ Friend Class Full3Dof
             TMP(i + 2 * st - 1, 0) = fr
         Next
         i = st
-        wNo0 = MyHouse.WallNo(i)
+        wNo0 = MyHouse.get_WallNo(i)
         ReDim wlocx0(CInt(wNo0 - 1)), wlocy0(CInt(wNo0 - 1))
         For ii = 1 To wNo0
-            wlocx0(ii - 1) = MyHouse.getwalllocx(i, ii) - MyHouse.cordX(i)
-            wlocy0(ii - 1) = MyHouse.getwalllocy(i, ii) - MyHouse.cordY(i)
+            wlocx0(ii - 1) = MyHouse.getwalllocx(i, ii) - MyHouse.get_CordX(i)
+            wlocy0(ii - 1) = MyHouse.getwalllocy(i, ii) - MyHouse.get_CordY(i)
         Next
         fx = 0.0
         fy = 0.0
@@ -914,7 +914,7 @@ Friend Class Full3Dof
         Dim wn As Integer
         For i = 1 To st
             StormSaveGloStream.WriteLine("the walls in story-" & CStr(i))
-            wn = MyHouse.WallNo(i)
+            wn = MyHouse.get_WallNo(i)
             StormSaveGloStream.Write(" Time (sec)  ")
             For j = 1 To wn
                 StormSaveGloStream.Write("Drift-Wall" & CStr(j) & "    " & "Force-wall" & CStr(j) & "    ")
@@ -961,13 +961,13 @@ Friend Class Full3Dof
 
         For Alst = 1 To st
             Dim wNo As Integer
-            wNo = MyHouse.WallNo(Alst)
+            wNo = MyHouse.get_WallNo(Alst)
             ReDim TmpWcox(CInt(wNo - 1)), tmpWcoy(CInt(wNo - 1)), TmpdWcx(CInt(wNo - 1)), TmpdWcy(CInt(wNo - 1))
             For Blst = 1 To wNo
-                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst)
-                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst)
-                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst - 1)
-                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst - 1)
+                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst)
+                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst)
+                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst - 1)
+                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst - 1)
             Next
             Dim ALX(), ALY(), vALX(), vALY() As Single
             ReDim ALX(2), vALX(2), ALY(2), vALY(2)
@@ -1030,13 +1030,13 @@ Friend Class Full3Dof
 
         For Alst = 1 To st
             Dim wNo As Integer
-            wNo = MyHouse.WallNo(Alst)
+            wNo = MyHouse.get_WallNo(Alst)
             ReDim TmpWcox(CInt(wNo - 1)), tmpWcoy(CInt(wNo - 1)), TmpdWcx(CInt(wNo - 1)), TmpdWcy(CInt(wNo - 1))
             For Blst = 1 To wNo
-                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst)
-                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst)
-                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst - 1)
-                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst - 1)
+                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst)
+                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst)
+                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst - 1)
+                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst - 1)
             Next
             Dim ALX(), ALY(), vALX(), vALY() As Single
             ReDim ALX(2), vALX(2), ALY(2), vALY(2)
@@ -1097,13 +1097,13 @@ Friend Class Full3Dof
         st0 = Element(1).GetNa
         For Alst = 1 To st
             Dim wNo As Integer
-            wNo = MyHouse.WallNo(Alst)
+            wNo = MyHouse.get_WallNo(Alst)
             ReDim TmpWcox(CInt(wNo - 1)), tmpWcoy(CInt(wNo - 1)), TmpdWcx(CInt(wNo - 1)), TmpdWcy(CInt(wNo - 1))
             For Blst = 1 To wNo
-                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst)
-                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst)
-                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.cordX(Alst - 1)
-                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.cordY(Alst - 1)
+                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst)
+                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst)
+                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_CordX(Alst - 1)
+                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_CordY(Alst - 1)
             Next
             Dim ALX(), ALY() As Single
             ReDim ALX(2), ALY(2)
@@ -1430,7 +1430,7 @@ Friend Class Full3Dof
         ' First pass: the largest damage index among walls with a positive nail spacing.
         For st = 1 To MyHouse.story
 
-            For wNo = 1 To MyHouse.WallNo(st)   'this loop accounts for the flexible wall, but not for heavy wall
+            For wNo = 1 To MyHouse.get_WallNo(st)   'this loop accounts for the flexible wall, but not for heavy wall
                 If (MyHouse.getWallNailSpaceE(st, wNo) > 0.0!) Then
                     indx = IndexCompact(st, wNo)
                     totalResult = Math.Max(totalResult, GetWallDI(st, wNo, CollapseDrift))
@@ -1671,19 +1671,19 @@ Friend Class Full3Dof
             Dim wNo0, wno1 As Integer
             Dim wlocx0() As Single, wlocy0() As Single, wlocx1() As Single, wlocy1() As Single
             Dim lndx() As Single, ndy() As Single
-            wNo0 = MyHouse.WallNo(ii)
-            wno1 = MyHouse.WallNo(ii + 1)
+            wNo0 = MyHouse.get_WallNo(ii)
+            wno1 = MyHouse.get_WallNo(ii + 1)
             ReDim wlocx0(CInt(wNo0 - 1)), wlocy0(CInt(wNo0 - 1))
             ReDim wlocx1(CInt(wno1 - 1)), wlocy1(CInt(wno1 - 1)), lndx(CInt(wno1 - 1)), ndy(CInt(wno1 - 1))
             For i = 1 To wNo0
-                wlocx0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.Cx(ii)
-                wlocy0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.Cy(ii)
+                wlocx0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.get_Cx(ii)
+                wlocy0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.get_Cy(ii)
             Next
             For i = 1 To wno1
-                wlocx1(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.Cx(ii)
-                wlocy1(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.Cy(ii)
-                lndx(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.Cx(ii + 1)
-                ndy(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.Cy(ii + 1)
+                wlocx1(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.get_Cx(ii)
+                wlocy1(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.get_Cy(ii)
+                lndx(i - 1) = MyHouse.getwalllocx(ii + 1, i) - MyHouse.get_Cx(ii + 1)
+                ndy(i - 1) = MyHouse.getwalllocy(ii + 1, i) - MyHouse.get_Cy(ii + 1)
             Next
             Dim kiL() As Single, kiR() As Single
             ReDim kiL(CInt(wNo0 - 1)), kiR(CInt(wno1 - 1))
@@ -1730,11 +1730,11 @@ Friend Class Full3Dof
         ii = st
         Dim tms0 As Integer
         Dim wlocxs0() As Single, wlocys0() As Single, kisL() As Single
-        tms0 = MyHouse.WallNo(ii)
+        tms0 = MyHouse.get_WallNo(ii)
         ReDim wlocxs0(CInt(tms0 - 1)), wlocys0(CInt(tms0 - 1)), kisL(CInt(tms0 - 1))
         For i = 1 To tms0
-            wlocxs0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.Cx(ii)
-            wlocys0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.Cy(ii)
+            wlocxs0(i - 1) = MyHouse.getwalllocx(ii, i) - MyHouse.get_Cx(ii)
+            wlocys0(i - 1) = MyHouse.getwalllocy(ii, i) - MyHouse.get_Cy(ii)
         Next
         For i = 1 To tms0
             indx = IndexCompact(ii, i)
@@ -1851,13 +1851,13 @@ Friend Class Full3Dof
 
         For Alst = 1 To st
             Dim wNo As Integer
-            wNo = MyHouse.WallNo(Alst)
+            wNo = MyHouse.get_WallNo(Alst)
             ReDim TmpWcox(CInt(wNo - 1)), tmpWcoy(CInt(wNo - 1)), TmpdWcx(CInt(wNo - 1)), TmpdWcy(CInt(wNo - 1))
             For Blst = 1 To wNo
-                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.Cx(Alst)
-                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.Cy(Alst)
-                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.Cx(Alst - 1)
-                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.Cy(Alst - 1)
+                TmpWcox(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_Cx(Alst)
+                tmpWcoy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_Cy(Alst)
+                If Alst > 1 Then TmpdWcx(Blst - 1) = MyHouse.getwalllocx(Alst, Blst) - MyHouse.get_Cx(Alst - 1)
+                If Alst > 1 Then TmpdWcy(Blst - 1) = MyHouse.getwalllocy(Alst, Blst) - MyHouse.get_Cy(Alst - 1)
             Next
             Dim ALX(), ALY(), vALX(), vALY() As Single
             ReDim ALX(2), vALX(2), ALY(2), vALY(2)
@@ -1951,7 +1951,7 @@ Friend Class Full3Dof
         Return MyHouse.story
     End Function
     Public Function WallNumber(ByVal st As Integer) As Integer
-        Return MyHouse.WallNo(st)
+        Return MyHouse.get_WallNo(st)
     End Function
     Public Function WallHeight(ByVal st As Integer, ByVal wn As Integer) As Single
         Return MyHouse.getwallHeight(st, wn)
@@ -2141,7 +2141,7 @@ Friend Class Full3Dof
         numCount = 0
         Dim tmpp() As Single
         For wn = 1 To st
-            For ii = 1 To Rinfo.WallNo(wn)
+            For ii = 1 To Rinfo.get_WallNo(wn)
                 If Rinfo.getwallmass(wn, ii) > -0.5 Then
                     ReDim Preserve Si(numCount), Sj(numCount), infoCol(numCount)
                     Si(numCount) = wn
@@ -2209,12 +2209,12 @@ Friend Class Full3Dof
     ''' </summary>
     Private Function GetCentroidDx(ByVal st As Integer)
         Dim value As Single
-        value = MyHouse.Cx(st) - MyHouse.cordX(st)
+        value = MyHouse.get_Cx(st) - MyHouse.get_CordX(st)
         Return value
     End Function
     Private Function GetCentroidDy(ByVal st As Integer)
         Dim value As Single
-        value = MyHouse.Cy(st) - MyHouse.cordY(st)
+        value = MyHouse.get_Cy(st) - MyHouse.get_CordY(st)
         Return value
     End Function
     ''' <summary>
@@ -2287,7 +2287,7 @@ Friend Class Full3Dof
             mystr.WriteLine()
             mystr.WriteLine("For story " & CStr(st))
             mystr.WriteLine("Wall " & vbTab & "Max Drift" & vbTab & "Max Force" & vbTab & "Energy Dissipation" & vbTab & "Damage index")
-            For i = 1 To MyHouse.WallNo(st)
+            For i = 1 To MyHouse.get_WallNo(st)
                 mystr.WriteLine("St" & CStr(st) & "W" & CStr(i) & ": " & Format(GetWallMaxX(st, i), "e6") & vbTab & Format(GetWallMaxF(st, i), "e6") & vbTab & Format(GetWallHystericE(st, i), "e6") & vbTab & Format(GetWallDI(st, i, 0.07!), "e6"))
             Next
         Next
@@ -2345,7 +2345,7 @@ Friend Class Full3Dof
         End If
         For i = 1 To st
             mystr2.WriteLine("the walls in story-" & CStr(i))
-            wn = MyHouse.WallNo(i)
+            wn = MyHouse.get_WallNo(i)
             mystr2.Write(" Time (sec)  ")
             For j = 1 To wn
                 mystr2.Write("Drift-Wall" & CStr(j) & "    " & "Force-wall" & CStr(j) & "    ")
@@ -2369,7 +2369,7 @@ Friend Class Full3Dof
         Dim totalW As Integer = 0
         Dim ii As Integer
         For ii = 1 To MyHouse.story
-            totalW = totalW + MyHouse.WallNo(ii)
+            totalW = totalW + MyHouse.get_WallNo(ii)
         Next
         TotalWno = totalW
     End Function

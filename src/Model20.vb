@@ -110,11 +110,11 @@ Public Class Model20
 
         hldSpr = 0
         For n1 = 1 To Nstory
-            Kwalls = Kwalls + Myhouse.WallNo(n1)
-            hldSpr = hldSpr + Myhouse.HoldNo(n1)
+            Kwalls = Kwalls + Myhouse.get_WallNo(n1)
+            hldSpr = hldSpr + Myhouse.get_HoldNo(n1)
             ' Initialize walks stories and walls in this same order. That is what lets it hand out
             ' the k-th pooled element of a type to the k-th wall of that type found here.
-            For n3 = 1 To Myhouse.WallNo(n1)
+            For n3 = 1 To Myhouse.get_WallNo(n1)
                 Select Case Myhouse.getwalltype(n1, n3)
                     Case 1                                          'The walltype 1 is no hysteric character,used 1 and 2 to do linear analysis
                         Nspr = Nspr + 1
@@ -249,7 +249,7 @@ Public Class Model20
             '
             For n2 = 1 To n1 'Loop the stories
                 'Find the wall number of k
-                n3 = Myhouse.WallNo(n2)
+                n3 = Myhouse.get_WallNo(n2)
                 'Redim the parameters vector at zero every itration
                 ReDim myspertya(39)
                 'Loop every wall parameter
@@ -288,12 +288,12 @@ Public Class Model20
                 Next
                 '
                 'Initialize the vertical elements
-                n3 = Myhouse.HoldNo(n2)
+                n3 = Myhouse.get_HoldNo(n2)
                 For n4 = 1 To n3        'change in to fps story at end to fit other code
                     Wn = IndexCompactV(n2, n4)
                     ' This replaces the array with the one HoldK returns. The ReDim at the top of
                     ' the next story gives the walls a fresh vector again.
-                    myspertya = Myhouse.HoldK(n2, n4)
+                    myspertya = Myhouse.get_HoldK(n2, n4)
                     ' Hold-downs are not grouped by type, so the pool index is simply the compact
                     ' index.
                     VElement(Wn) = Sprtyp6(Wn)
@@ -326,7 +326,7 @@ Public Class Model20
             Dim n1, n2 As Integer
             n1 = 0
             For n2 = 1 To st - 1
-                n1 = n1 + Myhouse.WallNo(n2)
+                n1 = n1 + Myhouse.get_WallNo(n2)
             Next
             'Return the w'th wall of the compact story storing sequence
             IndexCompact = n1 + w - 1
@@ -337,7 +337,7 @@ Public Class Model20
             Dim n1, n2 As Integer
             n1 = 0
             For n2 = 1 To st - 1
-                n1 = n1 + Myhouse.HoldNo(n2)
+                n1 = n1 + Myhouse.get_HoldNo(n2)
             Next
             IndexCompactV = n1 + w - 1
         End Function
@@ -368,18 +368,18 @@ Public Class Model20
             '
             If Nfps = 0 Then  'handle the base story DOF
                 For nst = 1 To Myhouse.story
-                    ax = Myhouse.CordX(nst)
-                    ay = Myhouse.CordY(nst)
+                    ax = Myhouse.get_CordX(nst)
+                    ay = Myhouse.get_CordY(nst)
                     ' Every wall in the story uses the height of wall 1 as its lever arm.
                     height = Myhouse.getwallHeight(nst, 1)  'assume uniform cross section
-                    ReDim WallK(0 To Myhouse.WallNo(nst) - 1)
-                    For n1 = 1 To Myhouse.WallNo(nst)
+                    ReDim WallK(0 To Myhouse.get_WallNo(nst) - 1)
+                    For n1 = 1 To Myhouse.get_WallNo(nst)
                         n2 = IndexCompact(nst, n1)
                         WallK(n1 - 1) = Element(n2).CurrentK
                     Next
                     '
                     Kell = New Single(11, 11) {}
-                    For n1 = 1 To Myhouse.WallNo(nst)
+                    For n1 = 1 To Myhouse.get_WallNo(nst)
                         xloc = Myhouse.getwalllocx(nst, n1)
                         yloc = Myhouse.getwalllocy(nst, n1)
                         dx = xloc - ax
@@ -451,11 +451,11 @@ Public Class Model20
                         End If
                     Next
                     'Vertical elements
-                    For n1 = 1 To Myhouse.HoldNo(nst)       'change in to fps story at end to fit other code
+                    For n1 = 1 To Myhouse.get_HoldNo(nst)       'change in to fps story at end to fit other code
                         ' Hold-downs act along Z with levers dy for Alpha and dx for Beta,
                         ' matching the map in UpdateVSpring.
-                        xloc = Myhouse.HoldLocX(nst, n1)
-                        yloc = Myhouse.HoldLocY(nst, n1)
+                        xloc = Myhouse.get_HoldLocX(nst, n1)
+                        yloc = Myhouse.get_HoldLocY(nst, n1)
                         dx = xloc - ax
                         dy = yloc - ay
                         n2 = IndexCompactV(nst, n1)
@@ -514,8 +514,8 @@ Public Class Model20
                 ReDim Kell(11, 11)
                 ' The bearing layer is referenced to story 1's point. UpdateFPS and AssembleF use
                 ' the same point for their bearing offsets.
-                ax = Myhouse.CordX(1)
-                ay = Myhouse.CordY(1)
+                ax = Myhouse.get_CordX(1)
+                ay = Myhouse.get_CordY(1)
                 For n4 = 1 To Nfps
                     fps_kx = BI_FPS(n4 - 1).K_X
                     fps_ky = BI_FPS(n4 - 1).K_Y
@@ -627,17 +627,17 @@ Public Class Model20
 
                 '
                 For nst = 1 To Myhouse.story
-                    ax = Myhouse.CordX(nst)
-                    ay = Myhouse.CordY(nst)
+                    ax = Myhouse.get_CordX(nst)
+                    ay = Myhouse.get_CordY(nst)
                     height = Myhouse.getwallHeight(nst, 1)  'assume uniform cross section
-                    ReDim WallK(0 To Myhouse.WallNo(nst) - 1)
-                    For n1 = 1 To Myhouse.WallNo(nst)
+                    ReDim WallK(0 To Myhouse.get_WallNo(nst) - 1)
+                    For n1 = 1 To Myhouse.get_WallNo(nst)
                         n2 = IndexCompact(nst, n1)
                         WallK(n1 - 1) = Element(n2).CurrentK
                     Next
                     '
                     Kell = New Single(11, 11) {}
-                    For n1 = 1 To Myhouse.WallNo(nst)
+                    For n1 = 1 To Myhouse.get_WallNo(nst)
                         xloc = Myhouse.getwalllocx(nst, n1)
                         yloc = Myhouse.getwalllocy(nst, n1)
                         dx = xloc - ax
@@ -700,9 +700,9 @@ Public Class Model20
                         End If
                     Next
                     'Vertical elements
-                    For n1 = 1 To Myhouse.HoldNo(nst)       'change in to fps story at end to fit other code
-                        xloc = Myhouse.HoldLocX(nst, n1)
-                        yloc = Myhouse.HoldLocY(nst, n1)
+                    For n1 = 1 To Myhouse.get_HoldNo(nst)       'change in to fps story at end to fit other code
+                        xloc = Myhouse.get_HoldLocX(nst, n1)
+                        yloc = Myhouse.get_HoldLocY(nst, n1)
                         dx = xloc - ax
                         dy = yloc - ay
                         n2 = IndexCompactV(nst, n1)
@@ -794,10 +794,10 @@ Public Class Model20
                 For nst = 1 To Nstory
                     xx = Myhouse.GetAreaCx(nst)
                     yy = Myhouse.GetAreaCy(nst)
-                    xc = Myhouse.CordX(nst)
-                    yc = Myhouse.CordY(nst)
+                    xc = Myhouse.get_CordX(nst)
+                    yc = Myhouse.get_CordY(nst)
                     cmx = 0 : Izz = 0 : Iyy = 0 : Ixx = 0 : Ixa = 0 : Iya = 0
-                    wnum = Myhouse.WallNo(nst)
+                    wnum = Myhouse.get_WallNo(nst)
                     ReDim x1(wnum - 1) : ReDim y1(wnum - 1) : ReDim mass0(wnum - 1)
                     ReDim masstheta(wnum - 1)
                     For n1 = 1 To wnum
@@ -866,10 +866,10 @@ Public Class Model20
                 For nst = 1 To Nstory
                     xx = Myhouse.GetAreaCx(nst)
                     yy = Myhouse.GetAreaCy(nst)
-                    xc = Myhouse.CordX(nst)
-                    yc = Myhouse.CordY(nst)
+                    xc = Myhouse.get_CordX(nst)
+                    yc = Myhouse.get_CordY(nst)
                     cmx = 0 : Izz = 0 : Iyy = 0 : Ixx = 0 : Ixa = 0 : Iya = 0
-                    wnum = Myhouse.WallNo(nst)
+                    wnum = Myhouse.get_WallNo(nst)
                     ReDim x1(wnum - 1) : ReDim y1(wnum - 1) : ReDim mass0(wnum - 1)
                     ReDim masstheta(wnum - 1)
                     For n1 = 1 To wnum
@@ -983,15 +983,15 @@ Public Class Model20
             If Nfps = 0 Then
                 'define the dimension of base story, change to fps story
                 For i = 1 To Myhouse.story
-                    For j = 1 To Myhouse.WallNo(i)
+                    For j = 1 To Myhouse.get_WallNo(i)
                         ReDim r(11)
                         'get the wall height
                         h = Myhouse.getwallHeight(i, 1) 'assume uniform cross section
                         Wn = IndexCompact(i, j)
                         f1 = Element(Wn).CurrentF
                         'get the wall location
-                        y1 = Myhouse.getwalllocy(i, j) - Myhouse.CordY(i)
-                        x1 = Myhouse.getwalllocx(i, j) - Myhouse.CordX(i)
+                        y1 = Myhouse.getwalllocy(i, j) - Myhouse.get_CordY(i)
+                        x1 = Myhouse.getwalllocx(i, j) - Myhouse.get_CordX(i)
                         'calculate the disp contribution from relative rotation of X and Y for this wall
                         If Myhouse.getwalldirection(i, j) = 1 Then
                             ' Each r entry equals the coefficient of that DOF in the wall
@@ -1019,15 +1019,15 @@ Public Class Model20
                         Next
                     Next
                     'calculate the disp contribution from relative rotation of XY with Z
-                    For j = 1 To Myhouse.HoldNo(i)
+                    For j = 1 To Myhouse.get_HoldNo(i)
                         ReDim r(11)
                         'get the wall height
                         h = Myhouse.getwallHeight(i, 1)  'assume uniform cross section
                         Wn = IndexCompactV(i, j)
                         f1 = VElement(Wn).CurrentF
                         'get the wall location
-                        y1 = Myhouse.HoldLocY(i, j) - Myhouse.CordY(i)
-                        x1 = Myhouse.HoldLocX(i, j) - Myhouse.CordX(i)
+                        y1 = Myhouse.get_HoldLocY(i, j) - Myhouse.get_CordY(i)
+                        x1 = Myhouse.get_HoldLocX(i, j) - Myhouse.get_CordX(i)
                         ReDim r(11)
                         ' These are the hold-down coefficients from UpdateVSpring.
                         r(2) = -1
@@ -1048,8 +1048,8 @@ Public Class Model20
                     fpx = BI_FPS(j - 1).F_X
                     fpy = BI_FPS(j - 1).F_Y
                     fpz = BI_FPS(j - 1).F_Z
-                    x1 = Myhouse.getFPSlocx(j) - Myhouse.CordX(1)
-                    y1 = Myhouse.getFPSlocy(j) - Myhouse.CordY(1)
+                    x1 = Myhouse.getFPSlocx(j) - Myhouse.get_CordX(1)
+                    y1 = Myhouse.getFPSlocy(j) - Myhouse.get_CordY(1)
                     'calculate the disp. contribution from relative rot of X and Y for every FPS
                     h = 10
                     'wall along the X direction
@@ -1092,15 +1092,15 @@ Public Class Model20
                 Next
                 'calculate the base story force vector
                 For i = 1 To Myhouse.story
-                    For j = 1 To Myhouse.WallNo(i)
+                    For j = 1 To Myhouse.get_WallNo(i)
                         ReDim r(11)
                         'get the wall height
                         h = Myhouse.getwallHeight(i, 1) 'assume uniform cross section
                         Wn = IndexCompact(i, j)
                         f1 = Element(Wn).CurrentF
                         'get the wall location
-                        y1 = Myhouse.getwalllocy(i, j) - Myhouse.CordY(i)
-                        x1 = Myhouse.getwalllocx(i, j) - Myhouse.CordX(i)
+                        y1 = Myhouse.getwalllocy(i, j) - Myhouse.get_CordY(i)
+                        x1 = Myhouse.getwalllocx(i, j) - Myhouse.get_CordX(i)
                         'calculate the disp contribution from relative rotation of X and Y for this wall
                         If Myhouse.getwalldirection(i, j) = 1 Then
                             r(0) = -1
@@ -1128,15 +1128,15 @@ Public Class Model20
                         Next
                     Next
                     'calculate the disp contribution from relative rotation of XY with Z
-                    For j = 1 To Myhouse.HoldNo(i)
+                    For j = 1 To Myhouse.get_HoldNo(i)
                         ReDim r(11)
                         'get the wall height
                         h = Myhouse.getwallHeight(i, 1)  'assume uniform cross section
                         Wn = IndexCompactV(i, j)
                         f1 = VElement(Wn).CurrentF
                         'get the wall location
-                        y1 = Myhouse.HoldLocY(i, j) - Myhouse.CordY(i)
-                        x1 = Myhouse.HoldLocX(i, j) - Myhouse.CordX(i)
+                        y1 = Myhouse.get_HoldLocY(i, j) - Myhouse.get_CordY(i)
+                        x1 = Myhouse.get_HoldLocX(i, j) - Myhouse.get_CordX(i)
                         ReDim r(11)
                         r(2) = -1
                         r(3) = -y1
@@ -1510,7 +1510,7 @@ Public Class Model20
             Dim n1, n2, n3 As Integer
             '
             For n1 = 1 To Myhouse.story
-                For n2 = 1 To Myhouse.HoldNo(n1)
+                For n2 = 1 To Myhouse.get_HoldNo(n1)
                     n3 = IndexCompactV(n1, n2)
                     VElement(n3).UpdateX(VElement(n3).CurrentX)
                     VElement(n3).UpdateF(VElement(n3).CurrentF)
@@ -1564,12 +1564,12 @@ Public Class Model20
                 End If
                 '
                 wh = Myhouse.getwallHeight(n1, 1)
-                x1 = Myhouse.CordX(n1)
-                y1 = Myhouse.CordY(n1)
-                For n4 = 1 To Myhouse.HoldNo(n1)
+                x1 = Myhouse.get_CordX(n1)
+                y1 = Myhouse.get_CordY(n1)
+                For n4 = 1 To Myhouse.get_HoldNo(n1)
                     Wn = IndexCompactV(n1, n4)
-                    b1 = Myhouse.HoldLocX(n1, n4) - x1 'thee wall is located at + distance
-                    b2 = Myhouse.HoldLocY(n1, n4) - y1
+                    b1 = Myhouse.get_HoldLocX(n1, n4) - x1 'thee wall is located at + distance
+                    b2 = Myhouse.get_HoldLocY(n1, n4) - y1
                     '
                     u1 = -R(2, 0) - R(3, 0) * b2 + R(4, 0) * b1 + R(8, 0) + R(9, 0) * b2 - R(10, 0) * b1
                     u1v = -Rv(2, 0) - Rv(3, 0) * b2 + Rv(4, 0) * b1 + Rv(8, 0) + Rv(9, 0) * b2 - Rv(10, 0) * b1
@@ -1620,9 +1620,9 @@ Public Class Model20
                 End If
                 '
                 wh = Myhouse.getwallHeight(n1, 1)
-                x1 = Myhouse.CordX(n1)
-                y1 = Myhouse.CordY(n1)
-                For n4 = 1 To Myhouse.WallNo(n1)
+                x1 = Myhouse.get_CordX(n1)
+                y1 = Myhouse.get_CordY(n1)
+                For n4 = 1 To Myhouse.get_WallNo(n1)
                     Wn = IndexCompact(n1, n4)
 
                     b1 = Myhouse.getwalllocx(n1, n4) - x1
@@ -1648,7 +1648,7 @@ Public Class Model20
             Dim n1, n2, n3 As Integer
             '
             For n1 = 1 To Myhouse.story
-                For n2 = 1 To Myhouse.WallNo(n1)
+                For n2 = 1 To Myhouse.get_WallNo(n1)
                     n3 = IndexCompact(n1, n2)
                     Element(n3).UpdateX(Element(n3).CurrentX)
                     Element(n3).UpdateV(Element(n3).CurrentV)
@@ -1691,9 +1691,9 @@ Public Class Model20
                     End If
                 End If
 
-                x0 = Myhouse.CordX(n1)
-                y0 = Myhouse.CordY(n1)
-                For n3 = 1 To Myhouse.WallNo(n1)
+                x0 = Myhouse.get_CordX(n1)
+                y0 = Myhouse.get_CordY(n1)
+                For n3 = 1 To Myhouse.get_WallNo(n1)
                     n4 = IndexCompact(n1, n3)
                     axx = Myhouse.getwalllocx(n1, n3)
                     ayy = Myhouse.getwalllocy(n1, n3)
@@ -1727,8 +1727,8 @@ Public Class Model20
                 R(i, 0) = CuX(i, 0) 'the displ has already relative to story center
                 Rv(i, 0) = CuV(i, 0)
             Next
-            xloc0 = Myhouse.CordX(1)
-            yloc0 = Myhouse.CordY(1)
+            xloc0 = Myhouse.get_CordX(1)
+            yloc0 = Myhouse.get_CordY(1)
 
             For i = 1 To Nfps
                 xloc = Myhouse.getFPSlocx(i) - xloc0
@@ -2064,7 +2064,7 @@ Public Class Model20
                 mystr.WriteLine()
                 mystr.WriteLine("For story " & n1)
                 mystr.WriteLine("Wall " & vbTab & "Max Drift" & vbTab & "Max Force" & vbTab & "Energy dissipation" & vbTab & "Damage Index")
-                For n3 = 1 To Myhouse.WallNo(n1)
+                For n3 = 1 To Myhouse.get_WallNo(n1)
                     mystr.WriteLine("St" & n1 & "W" & n3 & ": " & Format(GetWallMaxX(n1, n3), "e6") & vbTab & Format(GetWallMaxF(n1, n3), "e6") & vbTab & Format(GetWallHystericE(n1, n3), "e6") & vbTab & Format(GetWallDI(n1, n3, 0.07), "e6"))
                 Next
             Next
@@ -2076,7 +2076,7 @@ Public Class Model20
                 mystr.WriteLine()
                 mystr.WriteLine("For story " & n1)
                 mystr.WriteLine("Holdown " & vbTab & "Max uplift" & vbTab & "Max tension force" & vbTab & "Max compression" & vbTab & "Max compression force")
-                For n3 = 1 To Myhouse.HoldNo(n1)
+                For n3 = 1 To Myhouse.get_HoldNo(n1)
                     mystr.WriteLine("St" & n1 & "H" & n3 & ": " & Format(GetHoldMaxX(n1, n3), "e6") & vbTab & Format(GetHoldMaxF(n1, n3), "e6") & vbTab & Format(GetHoldMinX(n1, n3), "e6") & vbTab & Format(GetHoldMinF(n1, n3), "e6"))
                 Next
             Next
@@ -2117,7 +2117,7 @@ Public Class Model20
                 'It is possible and Output the response history
                 For ist = 1 To nst
                     mystr2.WriteLine("the walls in story-" & ist)
-                    im = Myhouse.WallNo(ist)
+                    im = Myhouse.get_WallNo(ist)
                     mystr2.Write(" Time (sec)  ")
                     For i = 1 To im
                         mystr2.Write("Drift-Wall" & i & "    Force-wall" & i & "    ")
@@ -2208,7 +2208,7 @@ Public Class Model20
                 'It is possible and Output the response history
                 For ist = 1 To nst
                     mystr2.WriteLine("the Holdown elements in story-" & ist)
-                    im = Myhouse.HoldNo(ist)
+                    im = Myhouse.get_HoldNo(ist)
                     mystr2.Write(" Time (sec)  ")
                     For i = 1 To im
                         mystr2.Write("Uplift-Holdown" & i & "    Force-Holdown" & i & "    ")
@@ -2294,7 +2294,7 @@ Public Class Model20
             'Calculate the damage index of the walls
 
             For a = 1 To Myhouse.story
-                For b = 1 To Myhouse.WallNo(a)
+                For b = 1 To Myhouse.get_WallNo(a)
                     ' Only walls with positive spacing enter the maximum, matching the zero
                     ' returned by GetWallDI otherwise.
                     If Myhouse.getWallNailSpaceE(a, b) > 0 Then 'The clear space >0 is a wall limit
@@ -2370,11 +2370,11 @@ Public Class Model20
         End Function
         'Using the original input Str no to get the wall number
         Public Function Wallno(ByVal st As Integer) As Integer
-            Wallno = Myhouse.WallNo(st)
+            Wallno = Myhouse.get_WallNo(st)
         End Function
         'Using the original input, get the Holdno for the particular story
         Public Function Holdno(ByVal st As Integer) As Integer
-            Holdno = Myhouse.HoldNo(st)
+            Holdno = Myhouse.get_HoldNo(st)
         End Function
         'add all the wall no for current story assly(not include fps story!)
         Public Function TotalWno() As Integer
@@ -2382,7 +2382,7 @@ Public Class Model20
 
             n = 0
             For i = 1 To Myhouse.story
-                n = n + Myhouse.WallNo(i)
+                n = n + Myhouse.get_WallNo(i)
             Next
             Return n
         End Function
@@ -2392,7 +2392,7 @@ Public Class Model20
 
             n = 0
             For i = 1 To Myhouse.story
-                n = n + Myhouse.HoldNo(i)
+                n = n + Myhouse.get_HoldNo(i)
             Next
             Return n
         End Function

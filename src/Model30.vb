@@ -140,9 +140,9 @@ Public Class Model30
 
         totalW = 0
 		For i = 1 To Nstory
-			totalStrip = totalStrip + Myhouse.WallNo(i)
-			totalW = totalW + Myhouse.HoldNo(i)
-            For j = 1 To Myhouse.WallNo(i)
+			totalStrip = totalStrip + Myhouse.get_WallNo(i)
+			totalW = totalW + Myhouse.get_HoldNo(i)
+            For j = 1 To Myhouse.get_WallNo(i)
                 Select Case Myhouse.getwalltype(i, j)
                     Case 1 : totaltype1 = totaltype1 + 1
                     Case 2 : totaltype2 = totaltype2 + 1
@@ -264,7 +264,7 @@ Public Class Model30
             ' without this ReDim the next story's wall values would be written into that array.
             ' Within the story, the same array is refilled for every wall.
             ReDim param(39)
-            For j = 1 To Myhouse.WallNo(i)
+            For j = 1 To Myhouse.get_WallNo(i)
                 ww = Myhouse.getwalltype(i, j)
 				idx = IndexCompact(i, j)
                 For kk = 0 To 39
@@ -294,9 +294,9 @@ Public Class Model30
                 End Select
             Next
 
-			For ww = 1 To Myhouse.HoldNo(i)
+			For ww = 1 To Myhouse.get_HoldNo(i)
                 idx = IndexCompactV(i, ww)
-                param = Myhouse.HoldK(i, ww)
+                param = Myhouse.get_HoldK(i, ww)
                 ' Holddown springs are pooled one-to-one by their compact index.
                 VElement(idx) = Sprtyp6(idx)
                 VElement(idx).SetParameter(param)
@@ -319,16 +319,16 @@ Public Class Model30
 		If Nwstack > 0 Then
 			For i = 1 To Nwstack
 				Wstack(i - 1).Construct(Myhouse.story, Myhouse.Get_WallStackType(i))
-				Wstack(i - 1).WallDirection = Myhouse.Get_WallStackDirection(i)
+				Wstack(i - 1).set_WallDirection(Myhouse.Get_WallStackDirection(i))
 				Wstack(i - 1).LocX = Myhouse.Get_WallStackLocX(i)
 				Wstack(i - 1).LocY = Myhouse.Get_WallStackLocY(i)
-				Wstack(i - 1).WallLength = Myhouse.Get_WallStackLength(i)
+				Wstack(i - 1).set_WallLength(Myhouse.Get_WallStackLength(i))
 				' A stack may stop below the roof; only its own stories get parameters.
 				For j = 1 To Wstack(i - 1).Story
-					Wstack(i - 1).WallParameter(j) = Myhouse.Get_WallStackParameter(i, j)
-					Wstack(i - 1).WallHeight(j) = Myhouse.Get_WallStackHeight(i, j)
-					Wstack(i - 1).WallRodParameter(j, Myhouse.Get_WallStackRodArea(i, j)) = Myhouse.Get_WallStackRodE(i, j)
-					Wstack(i - 1).WallVerticalP(j) = Myhouse.Get_WallStackVk(i, j)
+					Wstack(i - 1).set_WallParameter(j, Myhouse.Get_WallStackParameter(i, j))
+					Wstack(i - 1).set_WallHeight(j, Myhouse.Get_WallStackHeight(i, j))
+					Wstack(i - 1).set_WallRodParameter(j, Myhouse.Get_WallStackRodArea(i, j), Myhouse.Get_WallStackRodE(i, j))
+					Wstack(i - 1).set_WallVerticalP(j, Myhouse.Get_WallStackVk(i, j))
 				Next
 				Wstack(i - 1).Initialize()
 			Next
@@ -354,7 +354,7 @@ Public Class Model30
 		Dim ss, kk, rrr As Integer
 		rrr = 0
 		For ss = 1 To st - 1
-			rrr = rrr + Myhouse.WallNo(ss)
+			rrr = rrr + Myhouse.get_WallNo(ss)
 		Next
 		kk = rrr + w - 1
 		IndexCompact = kk
@@ -368,7 +368,7 @@ Public Class Model30
 		Dim ss, rrr As Integer
 		rrr = 0
 		For ss = 1 To st - 1
-			rrr = rrr + Myhouse.HoldNo(ss)
+			rrr = rrr + Myhouse.get_HoldNo(ss)
 		Next
 		IndexCompactV = rrr + w - 1
 	End Function
@@ -391,12 +391,12 @@ Public Class Model30
         ReDim AA(0 To totalDOF + 6 + WallStackDof(0), 0 To totalDOF + 6 + WallStackDof(0))
         If Nfps = 0 Then
             For w = 1 To Myhouse.story
-                rwx = Myhouse.CordX(w)
-                rwy = Myhouse.CordY(w)
+                rwx = Myhouse.get_CordX(w)
+                rwy = Myhouse.get_CordY(w)
                 ' All walls and holddowns of the story use the height of wall 1.
                 he = Myhouse.getwallHeight(w, 1)
-                ReDim param(0 To Myhouse.WallNo(w) - 1)
-                For mi = 1 To Myhouse.WallNo(w)
+                ReDim param(0 To Myhouse.get_WallNo(w) - 1)
+                For mi = 1 To Myhouse.get_WallNo(w)
                     n = IndexCompact(w, mi)
                     param(mi - 1) = Element(n).CurrentK()
                 Next
@@ -405,7 +405,7 @@ Public Class Model30
                 ' vector. For an X wall, drift = -X0 - he/2·Beta0 + y·Theta0 + X1 - he/2·Beta1 -
                 ' y·Theta1, the same vector AssembleF and UpdateSpring use.
                 ReDim rwk(0 To 11, 0 To 11)
-                For mi = 1 To Myhouse.WallNo(w)
+                For mi = 1 To Myhouse.get_WallNo(w)
                     wx = Myhouse.getwalllocx(w, mi)
                     wy = Myhouse.getwalllocy(w, mi)
                     x = wx - rwx
@@ -461,9 +461,9 @@ Public Class Model30
                 Next
                 ' Holddowns act in Z, with uplift = -Z0 - y·Alpha0 + x·Beta0 + Z1 + y·Alpha1 -
                 ' x·Beta1. Each is entered as RR·a·aᵀ.
-                For mi = 1 To Myhouse.HoldNo(w)
-                    x = Myhouse.HoldLocX(w, mi) - rwx
-                    y = Myhouse.HoldLocY(w, mi) - rwy
+                For mi = 1 To Myhouse.get_HoldNo(w)
+                    x = Myhouse.get_HoldLocX(w, mi) - rwx
+                    y = Myhouse.get_HoldLocY(w, mi) - rwy
                     n = IndexCompactV(w, mi)
                     RR = VElement(n).CurrentK() 'with direction Z
                     rwk(2, 2) += RR 'Z
@@ -545,9 +545,9 @@ Public Class Model30
                     MatB(3, 3) = Wstack(jk - 1).CurrentHold2K(w)
                     X = Wstack(jk - 1).LocX - rwx
                     Y = Wstack(jk - 1).LocY - rwy
-                    he = Wstack(jk - 1).WallHeight(w)
-                    rw = Wstack(jk - 1).WallLength
-                    If Wstack(jk - 1).WallDirection = 1.0 Then
+                    he = Wstack(jk - 1).get_WallHeight(w)
+                    rw = Wstack(jk - 1).get_WallLength()
+                    If Wstack(jk - 1).get_WallDirection() = 1.0 Then
                         TrMatA(0, 0) = -1.0
                         TrMatA(0, 4) = (-he / 2)
                         TrMatA(0, 5) = (Y)
@@ -674,8 +674,8 @@ Public Class Model30
             For w = 1 To Nstory
                 rwy = Myhouse.GetAreaCy(w)
                 rwx = Myhouse.GetAreaCx(w)
-                xc = Myhouse.CordX(w)
-                yc = Myhouse.CordY(w)
+                xc = Myhouse.get_CordX(w)
+                yc = Myhouse.get_CordY(w)
 
                 SumM = 0.0
                 sumIy = 0.0
@@ -684,7 +684,7 @@ Public Class Model30
                 SumMX = 0.0
                 SumMY = 0.0
 
-                Nments = Myhouse.WallNo(w)
+                Nments = Myhouse.get_WallNo(w)
                 ReDim X(0 To Nments - 1)
                 ReDim Y(0 To Nments - 1)
                 ReDim Mass(0 To Nments - 1)
@@ -764,7 +764,7 @@ Public Class Model30
                 For j = 1 To Nwstack
                     ' Rotational mass of each stack DOF from its length: WallLength 96 gives l = 8
                     ' and 8^4/12·50/386.4 ≈ 44.2.
-                    l = Wstack(j - 1).WallLength / 12
+                    l = Wstack(j - 1).get_WallLength() / 12
                     M(dof + 5 + j, dof + 5 + j) = l ^ 4 / 12 * 50 / 386.4
                 Next
             Next
@@ -776,8 +776,8 @@ Public Class Model30
             For w = 1 To Nstory
                 rwy = Myhouse.GetAreaCy(w)
                 rwx = Myhouse.GetAreaCx(w)
-                xc = Myhouse.CordX(w)
-                yc = Myhouse.CordY(w)
+                xc = Myhouse.get_CordX(w)
+                yc = Myhouse.get_CordY(w)
 
                 SumM = 0.0
                 sumIy = 0.0
@@ -786,7 +786,7 @@ Public Class Model30
                 SumMX = 0.0
                 SumMY = 0.0
 
-                Nments = Myhouse.WallNo(w)
+                Nments = Myhouse.get_WallNo(w)
                 ReDim X(0 To Nments - 1)
                 ReDim Y(0 To Nments - 1)
                 ReDim Mass(0 To Nments - 1)
@@ -904,13 +904,13 @@ Public Class Model30
         ReDim BB(0 To totalDOF, 0 To 0)
         If Nfps = 0 Then
             For w = 1 To Myhouse.story
-                For rr = 1 To Myhouse.WallNo(w)
+                For rr = 1 To Myhouse.get_WallNo(w)
                     ReDim rwk(0 To 11)
                     th = Myhouse.getwallHeight(w, 1)
                     dof = IndexCompact(w, rr)
                     f = Element(dof).CurrentF()
-                    Y = Myhouse.getwalllocy(w, rr) - Myhouse.CordY(w)
-                    X = Myhouse.getwalllocx(w, rr) - Myhouse.CordX(w)
+                    Y = Myhouse.getwalllocy(w, rr) - Myhouse.get_CordY(w)
+                    X = Myhouse.getwalllocx(w, rr) - Myhouse.get_CordX(w)
                     If Myhouse.getwalldirection(w, rr) = 1 Then
                         rwk(0) = -1.0
                         rwk(4) = (-th / 2)
@@ -937,13 +937,13 @@ Public Class Model30
                     Next
                 Next
                 ' for vertical element
-                For rr = 1 To Myhouse.HoldNo(w)
+                For rr = 1 To Myhouse.get_HoldNo(w)
                     ReDim rwk(0 To 11)
                     th = Myhouse.getwallHeight(w, 1)
                     dof = IndexCompactV(w, rr)
                     f = VElement(dof).CurrentF()
-                    Y = Myhouse.HoldLocY(w, rr) - Myhouse.CordY(w)
-                    X = Myhouse.HoldLocX(w, rr) - Myhouse.CordX(w)
+                    Y = Myhouse.get_HoldLocY(w, rr) - Myhouse.get_CordY(w)
+                    X = Myhouse.get_HoldLocX(w, rr) - Myhouse.get_CordX(w)
                     'Z with direction Z
                     ReDim rwk(0 To 11)
                     rwk(2) = (-1.0)
@@ -964,15 +964,15 @@ Public Class Model30
                     ' Stack forces are laid out over two whole blocks, including the stack
                     ' rotations at 5 + jk and 11 + Nwstack + jk, so they are added without a gap.
                     ReDim rwk(0 To 2 * (6 + Nwstack) - 1)
-                    X = Wstack(jk - 1).LocX - Myhouse.CordX(w)
-                    Y = Wstack(jk - 1).LocY - Myhouse.CordY(w)
-                    th = Wstack(jk - 1).WallHeight(w)
-                    rw = Wstack(jk - 1).WallLength
+                    X = Wstack(jk - 1).LocX - Myhouse.get_CordX(w)
+                    Y = Wstack(jk - 1).LocY - Myhouse.get_CordY(w)
+                    th = Wstack(jk - 1).get_WallHeight(w)
+                    rw = Wstack(jk - 1).get_WallLength()
                     rs = Wstack(jk - 1).CurrentWallF(w)
                     rkx = Wstack(jk - 1).CurrentVF(w)
                     rky = Wstack(jk - 1).CurrentHold1F(w)
                     rkz = Wstack(jk - 1).CurrentHold2F(w)
-                    If Wstack(jk - 1).WallDirection = 1.0 Then
+                    If Wstack(jk - 1).get_WallDirection() = 1.0 Then
                         rwk(0) = (-1.0) * (rs)
                         rwk(1) = 0
                         rwk(2) = (-1.0) * rkx + (-1.0) * rky + (-1.0) * (rkz)
@@ -1318,7 +1318,7 @@ Public Class Model30
     Private Sub WriteVSpring()
         Dim i, j, k As Integer
         For j = 1 To Myhouse.story
-            For k = 1 To Myhouse.HoldNo(j)
+            For k = 1 To Myhouse.get_HoldNo(j)
                 i = IndexCompactV(j, k)
                 VElement(i).UpdateX(VElement(i).CurrentX)
                 VElement(i).UpdateF(VElement(i).CurrentF)
@@ -1373,14 +1373,14 @@ Public Class Model30
 
             End If
             he = Myhouse.getwallHeight(ll, 1)
-            rwx = Myhouse.CordX(ll)
-            rwy = Myhouse.CordY(ll)
-            For mi = 1 To Myhouse.HoldNo(ll)
+            rwx = Myhouse.get_CordX(ll)
+            rwy = Myhouse.get_CordY(ll)
+            For mi = 1 To Myhouse.get_HoldNo(ll)
                 n = IndexCompactV(ll, mi)
                 ' The names are swapped here: y holds the X offset and x the Y offset. This makes
                 ' the expression match the holddown drift vector in AssembleK and AssembleF.
-                y = Myhouse.HoldLocX(ll, mi) - rwx
-                x = Myhouse.HoldLocY(ll, mi) - rwy
+                y = Myhouse.get_HoldLocX(ll, mi) - rwx
+                x = Myhouse.get_HoldLocY(ll, mi) - rwy
                 x1 = -Vx(2, 0) + (-Vx(3, 0) * x + Vx(4, 0) * y) + Vx(8, 0) + (Vx(9, 0) * x - Vx(10, 0) * y)
                 y1 = -Vs(2, 0) + (-Vs(3, 0) * x + Vs(4, 0) * y) + Vs(8, 0) + (Vs(9, 0) * x - Vs(10, 0) * y)
                 VElement(n).Update(x1, y1, DeltaT)
@@ -1415,16 +1415,16 @@ Public Class Model30
                     Vs(jk + kp, 0) = CuV(jk, 0)
                 Next
             End If
-            rwx = Myhouse.CordX(ll)
-            rwy = Myhouse.CordY(ll)
+            rwx = Myhouse.get_CordX(ll)
+            rwy = Myhouse.get_CordY(ll)
             For mi = 1 To Nwstack
-                he = Wstack(mi - 1).WallHeight(ll)
+                he = Wstack(mi - 1).get_WallHeight(ll)
                 X = Wstack(mi - 1).LocX - rwx
                 Y = Wstack(mi - 1).LocY - rwy
-                rw = Wstack(mi - 1).WallLength
+                rw = Wstack(mi - 1).get_WallLength()
 
                 'for the first wall in each section
-                If Wstack(mi - 1).WallDirection = 1.0 Then
+                If Wstack(mi - 1).get_WallDirection() = 1.0 Then
                     ' Shear deformation: the wall drift plus -he/2 times the stack rotation at
                     ' each end.
                     px1 = -Vx(0, 0) + (-Vx(4, 0) * (he / 2) + Vx(5, 0) * Y) + (-Vx(5 + mi, 0) * (he / 2)) + Vx(0 + kp, 0) + (-Vx(4 + kp, 0) * (he / 2) - Vx(5 + kp, 0) * Y - Vx(5 + kp + mi, 0) * (he / 2))
@@ -1437,7 +1437,7 @@ Public Class Model30
                 y1 = -Vs(2, 0) + (-Vs(3, 0) * Y + Vs(4, 0) * X) + Vs(2 + kp, 0) + (Vs(3 + kp, 0) * Y - Vs(4 + kp, 0) * X)
 
                 'for the second wall in each section
-                If Wstack(mi - 1).WallDirection = 1.0 Then
+                If Wstack(mi - 1).get_WallDirection() = 1.0 Then
                     ' End holddowns: vertical deformation plus or minus rw/2 times the stack
                     ' rotations. The sign pairs swap between X and Y stacks, matching the rows in
                     ' AssembleK.
@@ -1508,9 +1508,9 @@ Public Class Model30
 
             End If
             he = Myhouse.getwallHeight(ll, 1)
-            rwx = Myhouse.CordX(ll)
-            rwy = Myhouse.CordY(ll)
-            For mi = 1 To Myhouse.WallNo(ll)
+            rwx = Myhouse.get_CordX(ll)
+            rwy = Myhouse.get_CordY(ll)
+            For mi = 1 To Myhouse.get_WallNo(ll)
                 n = IndexCompact(ll, mi)
                 X = Myhouse.getwalllocx(ll, mi) - rwx
                 Y = Myhouse.getwalllocy(ll, mi) - rwy
@@ -1535,7 +1535,7 @@ Public Class Model30
     Private Sub UpdateVXF()
         Dim i, j, k As Integer
         For j = 1 To Myhouse.story
-            For k = 1 To Myhouse.WallNo(j)
+            For k = 1 To Myhouse.get_WallNo(j)
                 i = IndexCompact(j, k)
                 Element(i).UpdateX(Element(i).CurrentX)
                 Element(i).UpdateV(Element(i).CurrentV)
@@ -1578,9 +1578,9 @@ Public Class Model30
             End If
 
 
-            xc = Myhouse.CordX(w)
-            yc = Myhouse.CordY(w)
-            For mi = 1 To Myhouse.WallNo(w)
+            xc = Myhouse.get_CordX(w)
+            yc = Myhouse.get_CordY(w)
+            For mi = 1 To Myhouse.get_WallNo(w)
                 n = IndexCompact(w, mi)
                 x = Myhouse.getwalllocx(w, mi)
                 y = Myhouse.getwalllocy(w, mi)
@@ -1621,8 +1621,8 @@ Public Class Model30
             newV(ss, 0) = CuV(ss, 0)
         Next
 
-        X0 = Myhouse.CordX(1)
-        Y0 = Myhouse.CordY(1)
+        X0 = Myhouse.get_CordX(1)
+        Y0 = Myhouse.get_CordY(1)
         For w = 1 To Nfps
             x = Myhouse.getFPSlocx(w) - X0
             y = Myhouse.getFPSlocy(w) - Y0
@@ -2046,7 +2046,7 @@ Public Class Model30
             mystr.WriteLine()
             mystr.WriteLine("For story " + CStr(ss))
             mystr.WriteLine("Wall " + vbTab + "Max Drift" + vbTab + "Max Force" + vbTab + "Energy dissipation" + vbTab + "Damage Index")
-            For ww = 1 To Myhouse.WallNo(ss)
+            For ww = 1 To Myhouse.get_WallNo(ss)
                 mystr.WriteLine("St" + CStr(ss) + "W" + CStr(ww) + ": " + Format(GetWallMaxX(ss, ww), "e6") + vbTab + _
                 Format(GetWallMaxF(ss, ww), "e6") + vbTab + _
                 Format(GetWallHystericE(ss, ww), "e6") + vbTab + _
@@ -2062,7 +2062,7 @@ Public Class Model30
             mystr.WriteLine()
             mystr.WriteLine("For story " + CStr(ss))
             mystr.WriteLine("Holdown " + vbTab + "Max uplift" + vbTab + "Max tension force" + vbTab + "Max compression" + vbTab + "Max compression force")
-            For ww = 1 To Myhouse.HoldNo(ss)
+            For ww = 1 To Myhouse.get_HoldNo(ss)
                 mystr.WriteLine("St" + CStr(ss) + "H" + CStr(ww) + ": " + Format(GetHoldMaxX(ss, ww), "e6") + _
                 vbTab + Format(GetHoldMaxF(ss, ww), "e6") + _
                 vbTab + Format(GetHoldMinX(ss, ww), "e6") + _
@@ -2128,7 +2128,7 @@ Public Class Model30
 
         For kk = 1 To d
             mystr2.WriteLine("the walls in story-" + CStr(kk))
-            Nele = Myhouse.WallNo(kk)
+            Nele = Myhouse.get_WallNo(kk)
             'print out the header
             mystr2.Write(" Time (sec)  ")
             For jj = 1 To Nele
@@ -2225,7 +2225,7 @@ Public Class Model30
 
         For kk = 1 To d
             mystr2.WriteLine("the Holdown elements in story-" + CStr(kk))
-            Nele = Myhouse.HoldNo(kk)
+            Nele = Myhouse.get_HoldNo(kk)
             'print out the header
             mystr2.Write(" Time (sec)  ")
             For jj = 1 To Nele
@@ -2308,7 +2308,7 @@ Public Class Model30
         Dim value1, value2, value3 As Integer
         ot = 0
         For value1 = 1 To Myhouse.story
-            For value2 = 1 To Myhouse.WallNo(value1)
+            For value2 = 1 To Myhouse.get_WallNo(value1)
                 If Myhouse.getWallNailSpaceE(value1, value2) > 0 Then
                     value3 = IndexCompact(value1, value2)
                     ot = Max(ot, GetWallDI(value1, value2, CollapseDrift))
@@ -2382,18 +2382,18 @@ Public Class Model30
     End Function
 
     Function Wallno(ByVal st As Integer) As Integer
-        Return (Myhouse.WallNo(st))
+        Return (Myhouse.get_WallNo(st))
     End Function
 
     Function Holdno(ByVal st As Integer) As Integer
-        Return (Myhouse.HoldNo(st))
+        Return (Myhouse.get_HoldNo(st))
     End Function
 
     Function TotalWno() As Integer
         Dim jj As Integer, i As Integer
         jj = 0
         For i = 1 To Myhouse.story
-            jj = jj + Myhouse.WallNo(i)
+            jj = jj + Myhouse.get_WallNo(i)
         Next
         Return jj
     End Function
@@ -2402,7 +2402,7 @@ Public Class Model30
         Dim jj As Integer, i As Integer
         jj = 0
         For i = 1 To Myhouse.story
-            jj = jj + Myhouse.HoldNo(i)
+            jj = jj + Myhouse.get_HoldNo(i)
         Next
         Return jj
     End Function

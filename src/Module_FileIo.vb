@@ -1,5 +1,13 @@
 Imports System.IO
 Public Module Module_FileIo
+    ''' <summary>
+    ''' *.dat house files come from an older program whose layout this build does not know, so it
+    ''' tells the user and reports a failed load.
+    ''' </summary>
+    Public Function LoadHouseDat(ByVal fname As String, ByRef h As house) As Boolean
+        MessageBox.Show("This build can't read *.dat house files: " & fname, "Loading error")
+        Return False
+    End Function
     Public Function LoadHouseSap(ByVal fname As String, ByRef Hmodel As house) As Boolean
         Dim i, j, k As Integer
         Dim data As String
@@ -11,8 +19,11 @@ Public Module Module_FileIo
         Dim cter As Integer
         mystreamreader = New StreamReader(fname, False)
         success = False
-        'load wall no
+        ' The first line holds the story count, which sizes the house before anything else is read.
         data = mystreamreader.ReadLine
+        Hmodel.story = LineToArray1(data)(0)
+        Hmodel.initialize()
+        'load wall no
         data = mystreamreader.ReadLine
         dataarray = LineToArray1(data)
         ' Fewer wall counts than storeys aborts the load with False before anything else is read.
@@ -24,7 +35,7 @@ Public Module Module_FileIo
             For i = 0 To Hmodel.story - 1
                 spring(i) = dataarray(i)
             Next
-            Hmodel.WallNo = spring
+            Hmodel.set_WallNo(spring)
         End If
         Hmodel.Enable6DOF = False
         ' The wall-count line may carry a second block of story values: hold counts per storey,
@@ -32,7 +43,7 @@ Public Module Module_FileIo
         ' 3,3, and turns on Enable6DOF. Any shorter line leaves Enable6DOF False.
         If UBound(dataarray) >= Hmodel.story * 2 - 1 Then
             For i = 1 To Hmodel.story
-                Hmodel.HoldNo(i) = dataarray(i + Hmodel.story - 1)
+                Hmodel.set_HoldNo(i, dataarray(i + Hmodel.story - 1))
             Next
             Hmodel.Enable6DOF = True
         End If
@@ -40,7 +51,7 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallmass(i, j, dataarray(j - 1))
             Next
         Next
@@ -48,7 +59,7 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallrmass(i, j, dataarray(j - 1))
             Next
         Next
@@ -56,7 +67,7 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwalltype(i, j, dataarray(j - 1))
             Next
         Next
@@ -64,7 +75,7 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwalldirection(i, j, dataarray(j - 1))
             Next
         Next
@@ -72,7 +83,7 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwalllocx(i, j, dataarray(j - 1))
             Next
         Next
@@ -80,13 +91,13 @@ Public Module Module_FileIo
         For i = 1 To Hmodel.story
             data = mystreamreader.ReadLine
             dataarray = LineToArray1(data)
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwalllocy(i, j, dataarray(j - 1))
             Next
         Next
         'load parameter 
         For i = 1 To Hmodel.story
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 data = mystreamreader.ReadLine
                 dataarray = LineToArray1(data)
                 ' A fresh 40-slot array for every wall, so no two walls share one array. Slots
@@ -161,7 +172,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallLength(i, j, dataarray(j - 1))
             Next
         Next
@@ -184,7 +195,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignWallNailSpaceE(i, j, dataarray(j - 1))
             Next
         Next
@@ -207,7 +218,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallHeight(i, j, dataarray(j - 1))
             Next
         Next
@@ -230,7 +241,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallHoldK(i, j, dataarray(j - 1))
             Next
         Next
@@ -253,7 +264,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallHoldType(i, j, dataarray(j - 1))
             Next
         Next
@@ -275,7 +286,7 @@ Public Module Module_FileIo
                 mystreamreader = Nothing
                 Return success
             End If
-            For j = 1 To Hmodel.WallNo(i)
+            For j = 1 To Hmodel.get_WallNo(i)
                 Hmodel.assignwallKu(i, j, dataarray(j - 1))
             Next
         Next
@@ -286,7 +297,7 @@ Public Module Module_FileIo
                 'load Hx() 
                 data = mystreamreader.ReadLine
                 dataarray = LineToArray1(data)
-                For j = 1 To Hmodel.HoldNo(i)
+                For j = 1 To Hmodel.get_HoldNo(i)
                     Hmodel.assignHoldLocX(i, j, dataarray(j - 1))
                 Next
             Next
@@ -294,12 +305,12 @@ Public Module Module_FileIo
                 'load Hy() 
                 data = mystreamreader.ReadLine
                 dataarray = LineToArray1(data)
-                For j = 1 To Hmodel.HoldNo(i)
+                For j = 1 To Hmodel.get_HoldNo(i)
                     Hmodel.assignHoldlocY(i, j, dataarray(j - 1))
                 Next
             Next
             For i = 1 To Hmodel.story
-                For j = 1 To Hmodel.HoldNo(i)
+                For j = 1 To Hmodel.get_HoldNo(i)
                     data = mystreamreader.ReadLine
                     dataarray = LineToArray1(data)
                     Hmodel.assignHoldK(i, j, dataarray)
@@ -509,12 +520,12 @@ Public Module Module_FileIo
         mystreamwriter.WriteLine(mytempHouse.story)
         'save wall no
         For i = 1 To mytempHouse.story
-            mystreamwriter.Write(mytempHouse.WallNo(i) & " ")
+            mystreamwriter.Write(mytempHouse.get_WallNo(i) & " ")
         Next
         mystreamwriter.WriteLine()
         'save mass
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 ' "e4" keeps five significant digits, so values lose precision on a save and load
                 ' round trip.
                 mystreamwriter.Write(Format(mytempHouse.getwallmass(i, j), "e4") & " ")
@@ -523,42 +534,42 @@ Public Module Module_FileIo
         Next
 
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 mystreamwriter.Write(Format(mytempHouse.getwallrmass(i, j), "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         'save type() 
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 mystreamwriter.Write(mytempHouse.getwalltype(i, j) & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         'save WallDirection()
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 mystreamwriter.Write(mytempHouse.getwalldirection(i, j) & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         'save Locx
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 mystreamwriter.Write(Format(mytempHouse.getwalllocx(i, j), "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         'save Locy
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 mystreamwriter.Write(Format(mytempHouse.getwalllocy(i, j), "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         'save parameter
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 data = ""
                 ' Parameter count follows wall type: 1, 3, 10 or 16 values. Any other type writes
                 ' an empty line, which still takes one line in the file.
@@ -613,42 +624,42 @@ Public Module Module_FileIo
             Next
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 value = mytempHouse.getwallLength(i, j)
                 mystreamwriter.Write(Format(value, "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 value = mytempHouse.getWallNailSpaceE(i, j)
                 mystreamwriter.Write(Format(value, "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 value = mytempHouse.getwallHeight(i, j)
                 mystreamwriter.Write(Format(value, "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 value = mytempHouse.getwallHoldK(i, j)
                 mystreamwriter.Write(Format(value, "e4") & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 k = mytempHouse.getwallHoldType(i, j)
                 mystreamwriter.Write(k & " ")
             Next
             mystreamwriter.WriteLine()
         Next
         For i = 1 To mytempHouse.story
-            For j = 1 To mytempHouse.WallNo(i)
+            For j = 1 To mytempHouse.get_WallNo(i)
                 value = mytempHouse.getwallKu(i, j)
                 ' Ku uses "e2", so only three significant digits survive. Example: 1234.5 is saved
                 ' as 1.23e+003.
@@ -680,22 +691,22 @@ Public Module Module_FileIo
         Next
         mystreamwriter.WriteLine()
         'save parameter
-        For i = 1 To tempSbld.story
+        For i = 1 To mySbld.story
             data = ""
-            Select Case tempSbld.GetSpType(i)
+            Select Case mySbld.GetSpType(i)
                 Case 1
-                    data = Format(tempSbld.Getparameter(i, 1), "e4")
+                    data = Format(mySbld.Getparameter(i, 1), "e4")
                 Case 2
                     For j = 1 To 3
-                        data = data + " " + Format(tempSbld.Getparameter(i, j), "e4")
+                        data = data + " " + Format(mySbld.Getparameter(i, j), "e4")
                     Next
                 Case 3
                     For j = 1 To 10
-                        data = data + " " + Format(tempSbld.Getparameter(i, j), "e4")
+                        data = data + " " + Format(mySbld.Getparameter(i, j), "e4")
                     Next
                 Case 4
                     For j = 1 To 16
-                        data = data + " " + Format(tempSbld.Getparameter(i, j), "e4")
+                        data = data + " " + Format(mySbld.Getparameter(i, j), "e4")
                     Next
             End Select
             mystreamwriter.WriteLine(data)
@@ -1094,7 +1105,7 @@ Public Module Module_FileIo
         End If
 
         For i = 1 To stories
-            For j = 1 To myhouse.WallNo(i)
+            For j = 1 To myhouse.get_WallNo(i)
                 K = myhouse.getwallparameter(i, j, 1) * 2
                 myhouse.assignwallLength(i, j, W)
                 myhouse.assignWallNailSpaceE(i, j, B)
@@ -1112,7 +1123,7 @@ Public Module Module_FileIo
         Dim stories As Integer
         stories = myhouse.story
         For i = 1 To stories
-            For j = 1 To myhouse.WallNo(i)
+            For j = 1 To myhouse.get_WallNo(i)
                 myhouse.assignwallKu(i, j, -1)
             Next
         Next

@@ -42,7 +42,7 @@ Public Class RandomHouse
         If LoadHouseSap(Nfname, ModelThis) = False Then MessageBox.Show("Fail to load Norminal structure! output noting") : Return Nothing
         story = ModelThis.story
         For i = 1 To story
-            WallNo = ModelThis.WallNo(i)
+            WallNo = ModelThis.get_WallNo(i)
             For j = 1 To WallNo
                 ' One draw per wall is shared by parameters 1 and 2. For example, a reduction of
                 ' 0.05 turns a K of 1000 into 950.
