@@ -188,9 +188,9 @@ Partial Public Class FrmIDA
             Case 2
                 'Model13, Shear building model, number of story depends on wall institution 
                 k = SbldRecord(modelNo - NumberofHouse - 1).story
-                ' This model has one row per storey. It neither sizes nor fills GMaxDx, the
-                ' hold-down arrays or the FPS arrays.
-                ReDim GMaxX(k - 1, TotalNo - 1), GMaxF(k - 1, TotalNo - 1)
+                ' This model has one row per storey; GMaxDx holds the storeys' peak drifts. It
+                ' neither sizes nor fills the hold-down arrays or the FPS arrays.
+                ReDim GMaxX(k - 1, TotalNo - 1), GMaxF(k - 1, TotalNo - 1), GMaxDx(k - 1, TotalNo - 1)
                 ReDim GMaxA(k - 1, TotalNo - 1), GMaxAv(k - 1, TotalNo - 1)
                 ReDim LMaxX(k - 1, TotalNo - 1), LMaxF(k - 1, TotalNo - 1)
             Case 3
@@ -292,6 +292,8 @@ Partial Public Class FrmIDA
             Select Case SelectedModel
 
                 Case 0
+                    ' The model is told of the FPS choice, so its levels match the arrays sized above.
+                    If FPSenable Then mymodel0.EnableFPS() Else mymodel0.DisableFPS()
                     mymodel0.Initialize()
                     mymodel0.AveDt = adt
                     ' CheckBoxXY swaps the two horizontal records; the vertical record always goes
@@ -417,11 +419,13 @@ Partial Public Class FrmIDA
                         GMaxA(i - 1, IDAcount - 1) = mymodel2.GetGlobalMaxA(i - 1)
                         GMaxAv(i - 1, IDAcount - 1) = mymodel2.GetGlobalAverageMaxA(i - 1)
                         LMaxX(i - 1, IDAcount - 1) = mymodel2.GetLocalMaxX(i - 1)
+                        GMaxDx(i - 1, IDAcount - 1) = LMaxX(i - 1, IDAcount - 1)
                         LMaxF(i - 1, IDAcount - 1) = mymodel2.GetLocalMaxF(i - 1)
                     Next i
 
                 Case 3
                     'Model21, number of story depends on wall institution 
+                    If FPSenable Then mymodel3.EnableFPS() Else mymodel3.DisableFPS()
                     mymodel3.Initialize()
                     mymodel3.AveDt = adt
                     If CheckBoxXY.Checked Then

@@ -38,72 +38,72 @@ Partial Public Class FrmIDA
                 ClearPlot(floor)
                 Select Case SelectedModel
                     ' Model 0 packs dofid 0 to 29 as five blocks of six: GMaxX, GMaxDx, GMaxF,
-                    ' GMaxA and GMaxAv. The row is stid*stno plus dofid mod 6. For example, dofid
-                    ' 14 with stid 1 and stno 3 reads GMaxF row 5.
+                    ' GMaxA and GMaxAv. Rows are six a level, so the row is stid*6 plus dofid mod
+                    ' 6. For example, dofid 14 with stid 1 reads GMaxF row 8.
                     Case 0
                         stno = mymodel0.StoryNumber
                         For i = 0 To UBound(PGAx)
                             Select Case dofid
                                 Case 0
-                                    MyRes(i) = GMaxX(stid * stno, i)
+                                    MyRes(i) = GMaxX(stid * 6, i)
                                 Case 1
-                                    MyRes(i) = GMaxX(stid * stno + 1, i)
+                                    MyRes(i) = GMaxX(stid * 6 + 1, i)
                                 Case 2
-                                    MyRes(i) = GMaxX(stid * stno + 2, i)
+                                    MyRes(i) = GMaxX(stid * 6 + 2, i)
                                 Case 3
-                                    MyRes(i) = GMaxX(stid * stno + 3, i)
+                                    MyRes(i) = GMaxX(stid * 6 + 3, i)
                                 Case 4
-                                    MyRes(i) = GMaxX(stid * stno + 4, i)
+                                    MyRes(i) = GMaxX(stid * 6 + 4, i)
                                 Case 5
-                                    MyRes(i) = GMaxX(stid * stno + 5, i)
+                                    MyRes(i) = GMaxX(stid * 6 + 5, i)
                                 Case 6
-                                    MyRes(i) = GMaxDx(stid * stno, i)
+                                    MyRes(i) = GMaxDx(stid * 6, i)
                                 Case 7
-                                    MyRes(i) = GMaxDx(stid * stno + 1, i)
+                                    MyRes(i) = GMaxDx(stid * 6 + 1, i)
                                 Case 8
-                                    MyRes(i) = GMaxDx(stid * stno + 2, i)
+                                    MyRes(i) = GMaxDx(stid * 6 + 2, i)
                                 Case 9
-                                    MyRes(i) = GMaxDx(stid * stno + 3, i)
+                                    MyRes(i) = GMaxDx(stid * 6 + 3, i)
                                 Case 10
-                                    MyRes(i) = GMaxDx(stid * stno + 4, i)
+                                    MyRes(i) = GMaxDx(stid * 6 + 4, i)
                                 Case 11
-                                    MyRes(i) = GMaxDx(stid * stno + 5, i)
+                                    MyRes(i) = GMaxDx(stid * 6 + 5, i)
                                 Case 12
-                                    MyRes(i) = GMaxF(stid * stno, i)
+                                    MyRes(i) = GMaxF(stid * 6, i)
                                 Case 13
-                                    MyRes(i) = GMaxF(stid * stno + 1, i)
+                                    MyRes(i) = GMaxF(stid * 6 + 1, i)
                                 Case 14
-                                    MyRes(i) = GMaxF(stid * stno + 2, i)
+                                    MyRes(i) = GMaxF(stid * 6 + 2, i)
                                 Case 15
-                                    MyRes(i) = GMaxF(stid * stno + 3, i)
+                                    MyRes(i) = GMaxF(stid * 6 + 3, i)
                                 Case 16
-                                    MyRes(i) = GMaxF(stid * stno + 4, i)
+                                    MyRes(i) = GMaxF(stid * 6 + 4, i)
                                 Case 17
-                                    MyRes(i) = GMaxF(stid * stno + 5, i)
+                                    MyRes(i) = GMaxF(stid * 6 + 5, i)
                                 Case 18
-                                    MyRes(i) = GMaxA(stid * stno, i)
+                                    MyRes(i) = GMaxA(stid * 6, i)
                                 Case 19
-                                    MyRes(i) = GMaxA(stid * stno + 1, i)
+                                    MyRes(i) = GMaxA(stid * 6 + 1, i)
                                 Case 20
-                                    MyRes(i) = GMaxA(stid * stno + 2, i)
+                                    MyRes(i) = GMaxA(stid * 6 + 2, i)
                                 Case 21
-                                    MyRes(i) = GMaxA(stid * stno + 3, i)
+                                    MyRes(i) = GMaxA(stid * 6 + 3, i)
                                 Case 22
-                                    MyRes(i) = GMaxA(stid * stno + 4, i)
+                                    MyRes(i) = GMaxA(stid * 6 + 4, i)
                                 Case 23
-                                    MyRes(i) = GMaxA(stid * stno + 5, i)
+                                    MyRes(i) = GMaxA(stid * 6 + 5, i)
                                 Case 24
-                                    MyRes(i) = GMaxAv(stid * stno, i)
+                                    MyRes(i) = GMaxAv(stid * 6, i)
                                 Case 25
-                                    MyRes(i) = GMaxAv(stid * stno + 1, i)
+                                    MyRes(i) = GMaxAv(stid * 6 + 1, i)
                                 Case 26
-                                    MyRes(i) = GMaxAv(stid * stno + 2, i)
+                                    MyRes(i) = GMaxAv(stid * 6 + 2, i)
                                 Case 27
-                                    MyRes(i) = GMaxAv(stid * stno + 3, i)
+                                    MyRes(i) = GMaxAv(stid * 6 + 3, i)
                                 Case 28
-                                    MyRes(i) = GMaxAv(stid * stno + 4, i)
+                                    MyRes(i) = GMaxAv(stid * 6 + 4, i)
                                 Case 29
-                                    MyRes(i) = GMaxAv(stid * stno + 5, i)
+                                    MyRes(i) = GMaxAv(stid * 6 + 5, i)
                             End Select
                         Next i
                     ' Model 1 keeps three direction blocks of stno rows each, and dofid 0 to 14
@@ -242,26 +242,26 @@ Partial Public Class FrmIDA
                     Next i
                 End If
             Case 4
-                HouseRecord(modelNo - 1).PlotFPS(stid + 1, floor)
-                ' Floor results are mapped only for dofid 0 to 3.
+                HouseRecord(modelNo - 1).PlotFPS(eleid + 1, floor)
+                ' The isolator is the element; results are mapped only for dofid 0 to 3.
                 If dofid = 0 Then
                     For i = 0 To UBound(PGAx)
-                        MyRes(i) = FPS_X(stid, i)
+                        MyRes(i) = FPS_X(eleid, i)
                     Next i
                 End If
                 If dofid = 1 Then
                     For i = 0 To UBound(PGAx)
-                        MyRes(i) = FPS_Y(stid, i)
+                        MyRes(i) = FPS_Y(eleid, i)
                     Next i
                 End If
                 If dofid = 2 Then
                     For i = 0 To UBound(PGAx)
-                        MyRes(i) = FPS_FX(stid, i)
+                        MyRes(i) = FPS_FX(eleid, i)
                     Next i
                 End If
                 If dofid = 3 Then
                     For i = 0 To UBound(PGAx)
-                        MyRes(i) = FPS_FY(stid, i)
+                        MyRes(i) = FPS_FY(eleid, i)
                     Next i
                 End If
             Case Else
@@ -293,13 +293,13 @@ Partial Public Class FrmIDA
         ClearPlot(PBIDA)
         ClearPlot(PBFloor)
         RTResult.Clear()
-        ' Only walls and hold-downs have an element list, so story and floor plots ignore this
-        ' combo.
-        If PlotID = 2 Or PlotID = 3 Then
+        ' Walls, hold-downs and isolators have an element list, so story plots ignore this combo.
+        If PlotID = 2 Or PlotID = 3 Or PlotID = 4 Then
             stid = ComboBoxStory.SelectedIndex
             eleid = ComboBoxElement.SelectedIndex
             dofid = ComboBoxDof.SelectedIndex
-            If stid < 0 Then Exit Sub
+            ' The FPS view lists the isolators as elements and leaves the story list empty.
+            If stid < 0 And PlotID <> 4 Then Exit Sub
             ' Setting SelectedIndex raises this handler again before the call below runs. With no
             ' element chosen, the first item is used.
             If eleid < 0 Then ComboBoxElement.SelectedIndex = 0 : eleid = 0
@@ -326,12 +326,13 @@ Partial Public Class FrmIDA
             If dofid < 0 Then ComboBoxDof.SelectedIndex = 0 : dofid = 0
             resout(stid, eleid, dofid, PlotID, AxeID, PBFloor, PBIDA, RTResult)
         End If
-        ' Story and floor plots take no element. eleid is left at 0 here, and resout does not read
-        ' it for those plot types.
+        ' Story plots take no element, and resout does not read eleid for them; the FPS view
+        ' takes the isolator from the element list and has no story.
         If PlotID = 1 Or PlotID = 4 Then
             stid = ComboBoxStory.SelectedIndex
             dofid = ComboBoxDof.SelectedIndex
-            If stid < 0 Then Exit Sub
+            If PlotID = 4 Then eleid = ComboBoxElement.SelectedIndex : stid = 0
+            If stid < 0 Or eleid < 0 Then Exit Sub
             If dofid < 0 Then ComboBoxDof.SelectedIndex = 0 : dofid = 0
             resout(stid, eleid, dofid, PlotID, AxeID, PBFloor, PBIDA, RTResult)
         End If

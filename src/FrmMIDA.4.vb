@@ -138,8 +138,10 @@ Partial Public Class FrmMIDA
 
         Dim recfilename As String
 
-        recfilename = TextBoxScrName.Text
+        recfilename = ScriptName
         If IsFilename(recfilename) = False Then recfilename = MakeFname(recfilename)
+        ' The output files are named with the cleaned name.
+        ScriptName = recfilename
 
         ' Later paths are built by plain concatenation, so the folder needs a trailing backslash.
         ' CurrentPath must not be empty, or Substring throws.
@@ -1327,6 +1329,8 @@ Partial Public Class FrmMIDA
                                     GMaxAv(I - 1)(J - 1)(M - 1, K - 1) = Model2(I - 1).GetGlobalAverageMaxA(M - 1)
 
                                     LMaxX(I - 1)(J - 1)(M - 1, K - 1) = Model2(I - 1).GetLocalMaxX(M - 1)
+                                    ' The inter-story table of a shear building is its storeys' peak drifts.
+                                    GMaxDx(I - 1)(J - 1)(M - 1, K - 1) = LMaxX(I - 1)(J - 1)(M - 1, K - 1)
                                     LHysE(I - 1)(J - 1)(M - 1, K - 1) = Model2(I - 1).GetHystericE(M - 1)
                                     ' Shear springs carry no damage index here. The slot is stored
                                     ' as zero, and the shear-building local table does not print
@@ -1405,6 +1409,8 @@ Partial Public Class FrmMIDA
                                 GMaxAv(I - 1)(J - 1)(M - 1, 0) = Model2(I - 1).GetGlobalAverageMaxA(M - 1)
 
                                 LMaxX(I - 1)(J - 1)(M - 1, 0) = Model2(I - 1).GetLocalMaxX(M - 1)
+                                ' The inter-story table of a shear building is its storeys' peak drifts.
+                                GMaxDx(I - 1)(J - 1)(M - 1, 0) = LMaxX(I - 1)(J - 1)(M - 1, 0)
                                 LHysE(I - 1)(J - 1)(M - 1, 0) = Model2(I - 1).GetHystericE(M - 1)
                                 LwallDI(I - 1)(J - 1)(M - 1, 0) = 0
                                 LMaxF(I - 1)(J - 1)(M - 1, 0) = Model2(I - 1).GetLocalMaxF(M - 1)

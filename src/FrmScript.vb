@@ -103,7 +103,7 @@ Public Class FrmScript
             Case 1 'MDA
                 Dim i, j, k, l, m, n, o, p, ModelType As Integer
                 Dim eqno, pgano, stories, structureno, wn As Integer
-                Dim Gr, dmra, delta, acc, spectra, TT1 As Single
+                Dim Gr, GrScript, dmra, delta, acc, spectra, TT1 As Single
                 Dim structurename() As String
                 Dim Eqname() As String
                 Dim Eq(,) As Single
@@ -139,6 +139,7 @@ Public Class FrmScript
                     PGA(i - 1) = CSng(inputreader.ReadLine)
                 Next
                 Gr = CSng(inputreader.ReadLine) 'Eq pga ratio
+                GrScript = Gr
                 dmra = CSng(inputreader.ReadLine) 'Damping ratio
                 acc = CSng(inputreader.ReadLine) 'Time step to use
                 spectra = CSng(inputreader.ReadLine)
@@ -192,11 +193,10 @@ Public Class FrmScript
                                 ' outer loop.
                                 Eq = loadEq2(Eqname(n - 1))
                                 EqStat = EqStatus(Eq)
-                                ' Gr below -2.5 means the ratio is taken from the record as
-                                ' EqStat(1)/EqStat(2). Gr is overwritten, so later records and
-                                ' models keep the first record's ratio, and the report prints that
-                                ' value.
-                                If Gr < -2.5 Then
+                                ' A script Gr below -2.5 means each record's own ratio
+                                ' EqStat(1)/EqStat(2) is used for that record; the report prints the
+                                ' script's value.
+                                If GrScript < -2.5 Then
                                     If EqStat(2) = 0 Then
                                         MessageBox.Show("Error in " & Eqname(n - 1) & ": Ay=0", "Error")
                                         Exit Sub
@@ -336,7 +336,7 @@ Public Class FrmScript
                             outputwriter.Write(Format(PGA(i - 1), "e4") & "  ")
                         Next
                         outputwriter.WriteLine()
-                        outputwriter.WriteLine("Eq PGA ratio X:Y=" & Format(Gr, "e4"))
+                        outputwriter.WriteLine("Eq PGA ratio X:Y=" & Format(GrScript, "e4"))
                         outputwriter.WriteLine("Damping Ratio=" & Format(dmra, "e4"))
                         outputwriter.WriteLine("Time step used=" & Format(acc, "e4"))
                         outputwriter.WriteLine("Beginning of Global records----------------------")
@@ -482,9 +482,10 @@ Public Class FrmScript
                                 Next
                                 For o = 1 To pgano
                                     Dim PGAx As Single
-                                    ' UsePga picks a direct PGA or SaToPga. Gr and the direction
-                                    ' modes are not used here, so only X is loaded.
-                                    If UsePga Then PGAx = PGA(o - 1) Else PGAx = SaToPga(PGA(o - 1), spectra, TT1, PAx, delta)
+                                    ' The script's Sa period picks a direct PGA (0) or SaToPga, as
+                                    ' for houses. Gr and the direction modes are not used here, so
+                                    ' only X is loaded.
+                                    If spectra < 0.0000000001 Then PGAx = PGA(o - 1) Else PGAx = SaToPga(PGA(o - 1), spectra, TT1, PAx, delta)
                                     For p = 0 To UBound(Ax)
                                         Ax(p) = Eq(1, p) / EqStat(1) * PGAx * Gravity
                                     Next

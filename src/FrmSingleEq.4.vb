@@ -459,7 +459,7 @@ Partial Public Class FrmSingleEq
     ''' <summary>
     ''' This does the same as the ComboBoxStory handler, so any change must be made in both.
     ''' </summary>
-    Private Sub ComboBoxGdof_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboBoxGdof_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxGdof.SelectedIndexChanged
         If Me.ComboBoxGdof.SelectedIndex < 0 Then Me.ComboBoxGdof.SelectedIndex = 0
         If Me.ComboBoxStory.SelectedIndex < 0 Then Me.ComboBoxStory.SelectedIndex = 0
         Dim nSt, nGdof As Integer

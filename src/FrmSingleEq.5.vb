@@ -91,7 +91,7 @@ Partial Public Class FrmSingleEq
 	End Sub
 
 
-    Private Sub ButtonToFile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ButtonToFile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonToFile.Click
 
         Dim fname As String
         Dim SW As System.IO.StreamWriter

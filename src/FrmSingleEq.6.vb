@@ -3,7 +3,7 @@ Partial Public Class FrmSingleEq
 
     'temp varibles
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Dim GFactor As Single
         If CheckBoxG.Checked Then GFactor = 1 Else GFactor = 0
         If EQloaded = False Then
@@ -271,7 +271,7 @@ Partial Public Class FrmSingleEq
 
         MessageBox.Show("The collapse drift ratio must be a positive Number!")
     End Sub
-    Private Sub CheckBoxRnd_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub CheckBoxRnd_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxRnd.CheckedChanged
         If CheckBoxRnd.Checked Then
             TextBoxRmin.Enabled = True
             TextBoxRmax.Enabled = True

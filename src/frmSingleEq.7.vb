@@ -6,7 +6,7 @@ Partial Public Class FrmSingleEq
     ''' then lists the periods from EigPower. Only Selectedmodel 0 to 3 gets past the first Select,
     ''' so EigPower is never reached with results unset.
     ''' </summary>
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         Dim Inverse(,) As Single, Period(), TranM(,), Pcopy(,), results(,) As Single
 
         Dim StartRTB As System.Windows.Forms.RichTextBox
@@ -236,7 +236,7 @@ Partial Public Class FrmSingleEq
 
     End Sub
 
-    Private Sub CheckBoxFPS_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxFPS_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxFPS.CheckedChanged
 
 
     End Sub
@@ -245,7 +245,7 @@ Partial Public Class FrmSingleEq
     ''' Refills the story list with 1..StoryNumber and empties the second list, because wall output
     ''' uses that list's index as the wall number.
     ''' </summary>
-    Private Sub RB_wall_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RB_wall_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_wall.CheckedChanged
         If RB_wall.Checked = True Then
             ' The list is cleared before the model check, so an unhandled Selectedmodel leaves it
             ' empty while the labels and HysplotID keep their old values.
@@ -284,7 +284,7 @@ Partial Public Class FrmSingleEq
     ''' <summary>
     ''' Same as the wall handler, but the second list's index is taken as the hold-down number.
     ''' </summary>
-    Private Sub RB_hold_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RB_hold_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_hold.CheckedChanged
         If RB_hold.Checked = True Then
             Me.ComboBoxStoryH.Items.Clear()
             Dim i As Integer
@@ -322,7 +322,7 @@ Partial Public Class FrmSingleEq
     ''' Fills the first list with FPS numbers and the second with four plot types. Only models 0 and
     ''' 3 have FPS.
     ''' </summary>
-    Private Sub RB_FPS_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RB_FPS_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_FPS.CheckedChanged
         If RB_FPS.Checked = True Then
             ' For models 1 and 2 this clear runs and the handler then exits, so the list stays
             ' empty and HysplotID keeps its earlier value.
@@ -364,7 +364,7 @@ Partial Public Class FrmSingleEq
 
     End Sub
 
-    Private Sub ButtonQsave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonQsave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonQsave.Click
         Dim flnm As String
         Dim idstory As Integer, idplot As Integer
         ' An empty name falls back to a default, and a name that fails IsFilename is rebuilt by
@@ -446,7 +446,7 @@ Partial Public Class FrmSingleEq
     ''' <summary>
     ''' WriteE simply mirrors the checkbox state.
     ''' </summary>
-    Private Sub CheckBoxWriteE_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CheckBoxWriteE_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBoxWriteE.CheckedChanged
         If CheckBoxWriteE.Checked = True Then
             WriteE = True
         Else
