@@ -142,7 +142,8 @@ Public Class FrmVH
             TextBox9.Text = "1"
             TextBox9.Enabled = True
         Else
-            TextBox9.Text = ""
+            ' Simulate still reads a number here: no samples get the detailed log lines.
+            TextBox9.Text = "0"
             TextBox9.Enabled = False
         End If
     End Sub

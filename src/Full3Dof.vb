@@ -245,7 +245,7 @@ Friend Class Full3Dof
             CMwmd(ii - 1) = CMwmd(ii - 1) + MyHouse.GetStMass(ii)
             dx = MyHouse.GetAreaCx(ii) - wcox
             dy = MyHouse.GetAreaCy(ii) - wcoy
-            Jm(ii - 1) = Jm(ii - 1) + MyHouse.GetAreaJ(ii) * MyHouse.GetStDistMass(ii) + MyHouse.GetStMass(ii) * Math.Sqrt(dx ^ 2 + dy ^ 2)
+            Jm(ii - 1) = Jm(ii - 1) + MyHouse.GetAreaJ(ii) * MyHouse.GetStDistMass(ii) + MyHouse.GetStMass(ii) * (dx ^ 2 + dy ^ 2)
             Jml(ii - 1) = Jml(ii - 1) + (-MyHouse.GetStMass(ii) * dy)
             Jmd(ii - 1) = Jmd(ii - 1) + MyHouse.GetStMass(ii) * dx
 

@@ -151,9 +151,8 @@ Module Module_LossEstimation
             Frag = LossElement.GetEfrag(j)
 
             If Frag < 3 Then  '=====Only fragility 1 and 2 (limited and moderate damaged wall out of service will be identified for repair.
-                ' The raw peak wall displacement is passed here, not a drift ratio divided by
-                ' height as in SingleLoss.
-                Rpelevel = myFrag(Frag - 1).X2D(Model.GetWallMaxX(Nstory, nwall))
+                ' The wall fragility's X axis is the drift ratio, as SingleLoss computes it.
+                Rpelevel = myFrag(Frag - 1).X2D(Model.GetWallMaxX(Nstory, nwall) / Model.WallHeight(Nstory, nwall))
                 ' A wall mass of -1 marks the wall for repair when its damage level is below
                 ' Rlevel.
                 If Rpelevel < Rlevel Then defaulthouse.assignwallmass(Nstory, nwall, -1)
@@ -318,7 +317,7 @@ Module Module_LossEstimation
                 ReDim par(1)
                 Dat(j) = par
                 Dat(j)(0) = -10 : Dat(j)(1) = 0.1
-            ElseIf UBound(Dump(1)) >= 1 Then
+            ElseIf Dump(1) IsNot Nothing AndAlso UBound(Dump(1)) >= 1 Then
 
                 Dat(j) = DistFit(Dump(1), ML, "L"c)
 

@@ -330,7 +330,7 @@ Module Module_Reliability
         deltaArea = deltaMu * deltaStd
         ' postPara holds node values. The loops below evaluate the lognormal at each cell midpoint
         ' and weight it by that cell's averaged posterior mass.
-        postPara = BayesLognorPost(Data, MeanN, MeanMin, MeanMax, StdN, StdMin, StdMax)
+        postPara = BayesLognorPost1(Data, MeanN, MeanMin, MeanMax, StdN, StdMin, StdMax)
         ReDim PreBayesPDF(Xgrid_N)
         For i = 0 To Xgrid_N
             integ = 0

@@ -142,8 +142,8 @@ Public Class WallDataBase
                     PMid = Pmultiple(p3, Nmiddle)
                 End If
                 Dim middlelen As Single = ratio - (Nmiddle * 8)
-                ' A remainder of 0 (a length that is an exact multiple of 8) scales record 1 by
-                ' zero before Padd.
+                ' A remainder of 0 (a length that is an exact multiple of 8) leaves no rest wall
+                ' to add.
                 If middlelen <= 2 Then
                     PRest = Pmultiple(p1, middlelen / 2)
                 ElseIf middlelen <= 4 Then
@@ -152,8 +152,10 @@ Public Class WallDataBase
                     PRest = Pinterp(p2, (middlelen - 4) / 4, p3) 'Linear interpolation
                 End If
 
-                If Nmiddle > 0 Then
+                If Nmiddle > 0 And middlelen > 0 Then
                     Pn = Padd(PMid, PRest) 'Multilinear addition
+                ElseIf Nmiddle > 0 Then
+                    Pn = Pmultiple(PMid, 1)
                 Else
                     Pn = Pmultiple(PRest, 1)
                 End If

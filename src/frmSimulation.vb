@@ -609,15 +609,16 @@ Public Class FrmSimulation
          teq = 0
          ProgressBar2.Value = k
          ProgressBar2.Refresh()
-         ' Each sample keeps adding events until an inter-arrival draw longer than Duration, or
-         ' the accumulated teq past Duration, ends it; a sample may hold no events and a loss of
-         ' 0.
+         ' Each sample keeps adding events until the running time teq passes Duration, so every
+         ' counted event falls within the exposure period; a sample may hold no events and a loss
+         ' of 0.
          While teq <= Duration
             ' The occurrence rate is redrawn for every event from the CDF grid, and the
             ' inter-arrival time is then drawn from ExpRnd with it.
             timeAtEq = CDFgridRnd(eqhazard(0), eqhazard(1))
             time = ExpRnd(timeAtEq)
-            If time > Duration Then Exit While
+            teq += time
+            If teq > Duration Then Exit While
             ' Nc, ndc and NfirstEQ are never reset between samples, so they count over the whole
             ' run; NfirstEQ ends up counting only events below 0.2.
             Nc += 1
@@ -668,7 +669,6 @@ Public Class FrmSimulation
                tempX = maxloss
             End If
             LongtermLoss(k) += tempX
-            teq += time
          End While
       Next
       ' Get the loss stastistics
