@@ -200,6 +200,8 @@ Public Class ModelShearbld
                 For n = 0 To st - 1
                     CurrentX(n, 0) = pastX(n, 0) + thx(n, 0)
                     CurrentV(n, 0) = PastV(n, 0) + dpt1 * thx(n, 0) - dpt2 * PastV(n, 0)
+                    ' The peak displacement is taken at every step, as the springs take theirs.
+                    MbldX(n) = Math.Max(MbldX(n), Math.Abs(CurrentX(n, 0)))
                 Next
                 R = UpdateSpring(CurrentX, CurrentV)
                 gr = Module_matrix.FunMultiple(C, CurrentV)
@@ -222,7 +224,6 @@ Public Class ModelShearbld
                 BldA(n, j) = CurrentA(n, 0) - Ptx(n, 0)
                 ddX(n) = ddX(n) + BldA(n, j)
                 If i > AveragingN Then ddX(n) = ddX(n) - BldA(n, j - AveragingN)
-                MbldX(n) = Math.Max(MbldX(n), Math.Abs(CurrentX(n, 0)))
                 MbldF(n) = Math.Max(MbldF(n), Math.Abs(BldF(n, j)))
                 MbldA(n) = Math.Max(MbldA(n), Math.Abs(CurrentA(n, 0)))
                 MavbldA(n) = Math.Max(MavbldA(n), Math.Abs(ddX(n)) / AveragingN)

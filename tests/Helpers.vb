@@ -1,0 +1,89 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the data folder, an output folder, earthquake records written as .eq2
+''' files, and reflection on the windows' private fields.
+''' </summary>
+Friend Module Helpers
+    Friend Function DataFile(ByVal name As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", name)
+    End Function
+
+    ''' <summary>
+    ''' A new empty folder, given as the program joins names to CurrentPath (ending in "\").
+    ''' </summary>
+    Friend Function NewOutputPath() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "sapwood-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir & "\"
+    End Function
+
+    ''' <summary>
+    ''' Writes a record "t ax ay az" with n + 1 samples dt apart; accelerations in g.
+    ''' </summary>
+    Friend Function WriteRecord(ByVal n As Integer, ByVal dt As Single, ByVal ax As Func(Of Double, Double), ByVal ay As Func(Of Double, Double)) As String
+        Dim fname As String = Path.Combine(Path.GetTempPath(), "sapwood-tests", Guid.NewGuid().ToString("N") & ".eq2")
+        Directory.CreateDirectory(Path.GetDirectoryName(fname))
+        Using w As New StreamWriter(fname)
+            For i As Integer = 0 To n
+                Dim t As Double = i * dt
+                w.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "{0} {1} {2} 0", t, ax(t), ay(t)))
+            Next
+        End Using
+        Return fname
+    End Function
+
+    Friend Function Sine(ByVal amplitude As Double, ByVal hz As Double) As Func(Of Double, Double)
+        Return Function(t) amplitude * Math.Sin(2 * Math.PI * hz * t)
+    End Function
+
+    Friend Function GetField(ByVal obj As Object, ByVal name As String) As Object
+        Return FindField(obj, name).GetValue(obj)
+    End Function
+
+    Friend Sub SetField(ByVal obj As Object, ByVal name As String, ByVal value As Object)
+        FindField(obj, name).SetValue(obj, value)
+    End Sub
+
+    Private Function FindField(ByVal obj As Object, ByVal name As String) As Reflection.FieldInfo
+        Dim t As Type = obj.GetType()
+        While t IsNot Nothing
+            For Each f In t.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.DeclaredOnly)
+                If String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(f.Name, "_" & name, StringComparison.OrdinalIgnoreCase) Then Return f
+            Next
+            t = t.BaseType
+        End While
+        Throw New MissingFieldException(obj.GetType().Name, name)
+    End Function
+
+    Friend Function CallPrivate(ByVal obj As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return obj.GetType().GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(obj, args)
+    End Function
+
+    ''' <summary>
+    ''' The models loaded in the Work Space, as Add model leaves them.
+    ''' </summary>
+    Friend Sub LoadWorkSpace(ByVal houses() As house, ByVal sblds() As ShearBld)
+        PubSpace.HouseRecord = houses
+        PubSpace.NumberofHouse = houses.Length
+        PubSpace.LoadedFnameH = (From h In houses Select "house.sap").ToArray()
+        PubSpace.SbldRecord = sblds
+        PubSpace.NumberofSbld = sblds.Length
+        PubSpace.LoadedFnameS = (From s In sblds Select "sbld.sbd").ToArray()
+        PubSpace.Gravity = 386.4
+        PubSpace.UsePga = True
+        PubSpace.CurrentPath = NewOutputPath()
+    End Sub
+
+    Friend Function LoadHouse(ByVal name As String) As house
+        Dim h As New house
+        Assert.True(h.LoadfromSap(DataFile(name)))
+        Return h
+    End Function
+
+    Friend Function LoadSbldFile(ByVal name As String) As ShearBld
+        Dim s As New ShearBld
+        Assert.True(LoadSbld(DataFile(name), s))
+        Return s
+    End Function
+End Module

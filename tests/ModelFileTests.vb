@@ -1,0 +1,71 @@
+Public Class ModelFileTests
+    <Fact>
+    Public Sub SavedShearBuildingLoadsBackWithItsOwnValues()
+        Dim sb As ShearBld = LoadSbldFile("sbld2.sbd")
+        ' SaveSbld writes the building it is given, not the builder's global one.
+        PubSpace.tempSbld = New ShearBld
+        PubSpace.tempSbld.initialize(2)
+        Dim fname As String = Path.GetTempFileName()
+        Assert.True(SaveSbld(fname, sb))
+        Dim back As New ShearBld
+        Assert.True(LoadSbld(fname, back))
+        Assert.Equal(2, back.story)
+        For st As Integer = 1 To 2
+            Assert.Equal(sb.GetMass(st), back.GetMass(st))
+            Assert.Equal(sb.GetSpType(st), back.GetSpType(st))
+            For p As Integer = 1 To 10
+                Assert.Equal(sb.Getparameter(st, p), back.Getparameter(st, p), 3)
+            Next
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BuilderCreatesAHouseWhoseWallsAreNotYetDefined()
+        Using f As New FrmModelBuilder
+            f.Show()
+            f.TextBoxStory.Text = "2"
+            f.TextBoxWalls.Text = "2 1"
+            f.ButtonCreate.PerformClick()
+            Assert.Equal(2, PubSpace.tempHouse.story)
+            Assert.Equal(1, PubSpace.tempHouse.get_WallNo(2))
+            Assert.Equal(-1, PubSpace.tempHouse.getwalltype(1, 2))
+            Assert.Equal(2, f.TreeViewModel.Nodes(0).Nodes.Count)
+            Assert.True(f.ButtonSave.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LoadModelReadsASapHouseAsAddModelDoes()
+        Dim viaAdd As house = LoadHouse("house1.sap")
+        Dim viaLoad As New house
+        Assert.True(LoadHouseSap(DataFile("house1.sap"), viaLoad))
+        Assert.Equal(viaAdd.story, viaLoad.story)
+        Assert.Equal(viaAdd.get_WallNo(1), viaLoad.get_WallNo(1))
+        For w As Integer = 1 To 2
+            Assert.Equal(viaAdd.getwalltype(1, w), viaLoad.getwalltype(1, w))
+            Assert.Equal(viaAdd.getwalllocx(1, w), viaLoad.getwalllocx(1, w))
+            For p As Integer = 1 To 3
+                Assert.Equal(viaAdd.getwallparameter(1, w, p), viaLoad.getwallparameter(1, w, p))
+            Next
+        Next
+        Assert.Equal(viaAdd.GetStMass(1), viaLoad.GetStMass(1))
+        Assert.Equal(viaAdd.get_Cx(1), viaLoad.get_Cx(1))
+    End Sub
+
+    <Fact>
+    Public Sub StoryUpdateRecomputesTheArea()
+        Dim h As house = LoadHouse("house1.sap")
+        LoadWorkSpace({h}, {})
+        Using f As New FrmStory
+            f.initialize(1, 1)
+            f.Show()
+            f.ListBoxNode.Items.Clear()
+            For Each node As String In {"0, 0", "480, 0", "480, 240", "0, 240"}
+                f.ListBoxNode.Items.Add(node)
+            Next
+            f.Button5.PerformClick()
+        End Using
+        Assert.Equal(480.0! * 240.0! * 0.0001!, h.GetStMass(1), 3)
+        Assert.Equal(240.0!, h.GetAreaCx(1), 3)
+    End Sub
+End Class
