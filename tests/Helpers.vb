@@ -64,6 +64,8 @@ Friend Module Helpers
     ''' The models loaded in the Work Space, as Add model leaves them.
     ''' </summary>
     Friend Sub LoadWorkSpace(ByVal houses() As house, ByVal sblds() As ShearBld)
+        ' The main window exists first: its constructor resets CurrentPath.
+        FrmMain.DefInstance.Enabled = True
         PubSpace.HouseRecord = houses
         PubSpace.NumberofHouse = houses.Length
         PubSpace.LoadedFnameH = (From h In houses Select "house.sap").ToArray()
@@ -86,4 +88,30 @@ Friend Module Helpers
         Assert.True(LoadSbld(DataFile(name), s))
         Return s
     End Function
+End Module
+
+Friend Module Windows
+    ''' <summary>
+    ''' Raises a control's Click event as a user's click does, also for a control on a tab page
+    ''' that is not in front (where PerformClick does nothing).
+    ''' </summary>
+    Friend Sub Click(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Puts a record into an analysis window the way its Load button does after the file dialog.
+    ''' </summary>
+    Friend Sub LoadRecordInto(ByVal form As Form, ByVal fname As String)
+        Dim eq(,) As Single = loadEq2(fname)
+        Dim n As Integer = UBound(eq, 2)
+        Dim t(n), ax(n), ay(n), az(n) As Single
+        For i As Integer = 0 To n
+            t(i) = eq(0, i) : ax(i) = eq(1, i) : ay(i) = eq(2, i) : az(i) = eq(3, i)
+        Next
+        Dim stat() As Single = EqStatus(eq)
+        SetField(form, "EQt", t) : SetField(form, "EQax", ax) : SetField(form, "EQay", ay) : SetField(form, "EQaz", az)
+        SetField(form, "maxEQax", stat(1)) : SetField(form, "maxEQay", stat(2)) : SetField(form, "maxEQaz", stat(3))
+        SetField(form, "EQdt", stat(7)) : SetField(form, "EQloaded", True)
+    End Sub
 End Module

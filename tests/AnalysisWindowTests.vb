@@ -1,0 +1,26 @@
+Public Class AnalysisWindowTests
+    <Fact>
+    Public Sub EqExcitationOfAHouseWritesThePeaksTheModelReports()
+        LoadWorkSpace({LoadHouse("house1.sap")}, {})
+        Dim record As String = WriteRecord(400, 0.01F, Sine(0.3, 2), Sine(0.2, 3))
+        Using boxes As New MessageBoxes, f As New FrmSingleEq
+            f.Show()
+            f.ComboBoxStructure.SelectedIndex = 0
+            f.RBSAWS.Checked = True
+            Click(f.Button1)
+            LoadRecordInto(f, record)
+            Click(f.ButtonAnalysis)
+            ' The analysis checks RB_wall, whose handler readies the wall hysteresis plots.
+            Assert.Equal(1, GetField(f, "HysplotID"))
+            f.CheckBoxOutHysteresis.Checked = True
+            f.TextBoxModelName.Text = "run1"
+            Click(f.ButtonToFile)
+            Dim model As Full3Dof = GetField(f, "myModel1")
+            Dim gen As String = File.ReadAllText(PubSpace.CurrentPath & "run1.gen")
+            Assert.True(model.GetGlobalMaxX(0) > 0)
+            Assert.Contains(Format(model.GetGlobalMaxX(0), "e6"), gen)
+            Assert.Contains(Format(model.GetWallMaxX(1, 2), "e6"), gen)
+            Assert.True(File.Exists(PubSpace.CurrentPath & "run1.hys"))
+        End Using
+    End Sub
+End Class
