@@ -490,7 +490,7 @@ Partial Class FrmVH
         Me.TextBox9.Name = "TextBox9"
         Me.TextBox9.Size = New System.Drawing.Size(48, 20)
         Me.TextBox9.TabIndex = 32
-        Me.TextBox9.Text = ""
+        Me.TextBox9.Text = "0"
         '
         'Label23
         '
