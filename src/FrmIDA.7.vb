@@ -169,7 +169,7 @@ Partial Public Class FrmIDA
 
 		If RBGlobal.Checked = True Then
 			Select Case SelectedModel
-				Case 0
+				Case 0, 3
 					' list story no
 					ComboBoxStory.Items.Clear()
 					ComboBoxElement.Items.Clear()
@@ -179,7 +179,7 @@ Partial Public Class FrmIDA
 					If FPSenable = True Then
 						ComboBoxStory.Items.Add("Base")
 					End If
-					For i = 1 To mymodel0.StoryNumber
+					For i = 1 To HouseModel.StoryNumber
 						ComboBoxStory.Items.Add(i)
 					Next i
 					' list dof
@@ -315,7 +315,7 @@ Partial Public Class FrmIDA
 					Exit Sub
 			End Select
 
-			' Reached only for the three known models, because Case Else exits first.
+			' Reached only for the known models, because Case Else exits first.
 			PlotID = 1
 		End If
 	End Sub
@@ -325,11 +325,11 @@ Partial Public Class FrmIDA
 		Dim i As Integer
 		If RBWall.Checked = True Then
 			Select Case SelectedModel
-				Case 0
+				Case 0, 3
 					' list story no
 					ComboBoxStory.Items.Clear()
 					ComboBoxElement.Items.Clear()
-					For i = 1 To mymodel0.StoryNumber
+					For i = 1 To HouseModel.StoryNumber
 						ComboBoxStory.Items.Add(i)
 					Next i
 					' list dof
@@ -400,13 +400,13 @@ Partial Public Class FrmIDA
 		Dim i As Integer
 		If RBHold.Checked = True Then
 			Select Case SelectedModel
-				Case 0
+				Case 0, 3
 					' list story no
 					ComboBoxStory.Items.Clear()
 					ComboBoxElement.Items.Clear()
 
 
-					For i = 1 To mymodel0.StoryNumber
+					For i = 1 To HouseModel.StoryNumber
 						ComboBoxStory.Items.Add(i)
 					Next i
 
@@ -433,7 +433,7 @@ Partial Public Class FrmIDA
 					'Z listing
 					ComboBoxStory.Text = ""
 					ComboBoxStory.Enabled = True
-					' Set only for SelectedModel 0. For any other model PlotID is left unchanged.
+					' Set only for SelectedModel 0 and 3. For any other model PlotID is left unchanged.
 					PlotID = 3
 			End Select
 
@@ -446,13 +446,13 @@ Partial Public Class FrmIDA
 		Dim i As Integer
 		If RBFPS.Checked = True Then
 			Select Case SelectedModel
-				Case 0
+				Case 0, 3
 					' list FPS no
 					ComboBoxStory.Items.Clear()
 					ComboBoxElement.Items.Clear()
 
 					' Isolators are listed as elements, and the story list is left empty.
-					For i = 1 To mymodel0.FPSnumber
+					For i = 1 To HouseModel.FPSnumber
 						ComboBoxElement.Items.Add(i)
 					Next i
 					ComboBoxDof.Items.Clear()
@@ -572,7 +572,7 @@ Partial Public Class FrmIDA
 		RTResult.Clear()
 
 		Select Case SelectedModel
-			Case 0
+			Case 0, 3
 				Select Case PlotID
 					Case 1
 						'X,Y Time History
@@ -598,14 +598,14 @@ Partial Public Class FrmIDA
 						ComboBoxElement.Items.Clear()
 						' Wallno is given the story label, not the combo index. The wall view adds
 						' no "Base" entry, so the label is the story number.
-						tm = mymodel0.Wallno(ComboBoxStory.Text)
+						tm = HouseModel.Wallno(ComboBoxStory.Text)
 						For i = 1 To tm
 							ComboBoxElement.Items.Add(i)
 						Next i
 					Case 3
 						' list holdown no
 						ComboBoxElement.Items.Clear()
-						tm = mymodel0.Holdno(ComboBoxStory.Text)
+						tm = HouseModel.Holdno(ComboBoxStory.Text)
 						For i = 1 To tm
 							ComboBoxElement.Items.Add(i)
 						Next i

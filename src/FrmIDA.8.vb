@@ -37,11 +37,11 @@ Partial Public Class FrmIDA
             Case 1
                 ClearPlot(floor)
                 Select Case SelectedModel
-                    ' Model 0 packs dofid 0 to 29 as five blocks of six: GMaxX, GMaxDx, GMaxF,
+                    ' Models 0 and 3 pack dofid 0 to 29 as five blocks of six: GMaxX, GMaxDx, GMaxF,
                     ' GMaxA and GMaxAv. Rows are six a level, so the row is stid*6 plus dofid mod
                     ' 6. For example, dofid 14 with stid 1 reads GMaxF row 8.
-                    Case 0
-                        stno = mymodel0.StoryNumber
+                    Case 0, 3
+                        stno = HouseModel.StoryNumber
                         For i = 0 To UBound(PGAx)
                             Select Case dofid
                                 Case 0
@@ -211,9 +211,9 @@ Partial Public Class FrmIDA
                 ' counting from one.
                 HouseRecord(modelNo - 1).PlotWall(stid + 1, eleid + 1, floor)
                 Select Case SelectedModel
-                    Case 0
-                        ' index stays 0 if SelectedModel is neither 0 nor 1, so row 0 is read.
-                        index = mymodel0.IndexCompact(stid + 1, eleid + 1)
+                    Case 0, 3
+                        ' index stays 0 for the shear building, so row 0 is read.
+                        index = HouseModel.IndexCompact(stid + 1, eleid + 1)
                     Case 1
                         index = mymodel1.IndexCompact(stid + 1, eleid + 1)
                 End Select
@@ -230,8 +230,8 @@ Partial Public Class FrmIDA
                 End If
             Case 3
                 HouseRecord(modelNo - 1).PlotHold(stid + 1, eleid + 1, floor)
-                ' The hold-down row always comes from mymodel0, whatever SelectedModel is.
-                index = mymodel0.IndexCompactV(stid + 1, eleid + 1)
+                ' The hold-down row comes from the house model that ran.
+                index = HouseModel.IndexCompactV(stid + 1, eleid + 1)
                 If dofid = 0 Then
                     For i = 0 To UBound(PGAx)
                         MyRes(i) = LMaxXH(index, i)

@@ -115,6 +115,16 @@ Partial Public Class FrmIDA 'Incremental dynamic analysis window
     Private mymodel1 As Full3Dof
     Private mymodel2 As ModelShearbld
     Private mymodel3 As Model21
+    ''' <summary>
+    ''' The house model that ran: Model21 for a house with wall stacks, else Model20. The result
+    ''' views and the report read it through the members the two share.
+    ''' </summary>
+    Private ReadOnly Property HouseModel() As Object
+        Get
+            If SelectedModel = 3 Then Return mymodel3
+            Return mymodel0
+        End Get
+    End Property
     Private SineTermN As Integer
     Private stDof As Integer
     Private modelfilename As String

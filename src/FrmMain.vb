@@ -48,7 +48,7 @@ Public Class FrmMain
                     ReDim Preserve LoadedFnameH(NumberofHouse)
                     LoadedFnameH(NumberofHouse) = TextFound
                     HouseRecord(NumberofHouse) = New house
-                    isLoaded = LoadHouseSap(TextFound, HouseRecord(NumberofHouse))
+                    isLoaded = HouseRecord(NumberofHouse).LoadfromSap(TextFound)
                     If isLoaded Then
                         NumberofHouse = NumberofHouse + 1
                     End If
@@ -289,8 +289,7 @@ Public Class FrmMain
                     ReDim Preserve LoadedFnameH(NumberofHouse)
                     LoadedFnameH(NumberofHouse) = TextFound
                     HouseRecord(NumberofHouse) = New house
-                    ' Add model loads .sap through the house's own LoadfromSap, while the File
-                    ' menu uses LoadHouseSap.
+                    ' Add model loads .sap through the house's own LoadfromSap, as the File menu does.
                     isLoaded = HouseRecord(NumberofHouse).LoadfromSap(TextFound)
                     If isLoaded Then
                         NumberofHouse = NumberofHouse + 1

@@ -170,11 +170,11 @@ Public Class FrmScript
                         For k = 1 To structureno
                             s(k - 1) = New House
                             ' The loader is chosen by the last three characters, case-sensitive.
-                            ' Only "sap" goes to LoadHouseSap. A name shorter than three
+                            ' Only "sap" goes to the house's own LoadfromSap. A name shorter than three
                             ' characters makes Substring throw.
                             Select Case structurename(k - 1).Substring(structurename(k - 1).Length - 3)
                                 Case "sap"
-                                    If Not LoadHouseSap(structurename(k - 1), s(k - 1)) Then
+                                    If Not s(k - 1).LoadfromSap(structurename(k - 1)) Then
                                         MessageBox.Show("file load error at " & structurename(k - 1), "Error")
                                         Exit Sub
                                     End If

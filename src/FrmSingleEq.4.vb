@@ -211,6 +211,8 @@ Partial Public Class FrmSingleEq
                 ComboBoxWallH.Text = ""
                 RB_wall.Enabled = True
                 RB_hold.Enabled = True
+                RB_wall.Visible = True
+                RB_hold.Visible = True
                 RB_wall.Checked = True
                 MessageBox.Show("Analysis Completed!", "Done")
                 TabPageMode.Enabled = True
@@ -259,6 +261,7 @@ Partial Public Class FrmSingleEq
                 ComboBoxWallH.Text = ""
                 RB_wall.Enabled = True
                 RB_hold.Enabled = False
+                RB_wall.Visible = True
                 RB_wall.Checked = True
                 RB_FPS.Enabled = False
                 RB_FPS.Visible = False
@@ -383,6 +386,8 @@ Partial Public Class FrmSingleEq
                 ComboBoxWallH.Text = ""
                 RB_wall.Enabled = True
                 RB_hold.Enabled = True
+                RB_wall.Visible = True
+                RB_hold.Visible = True
                 RB_wall.Checked = True
                 MessageBox.Show("Analysis Completed!", "Done")
                 TabPageMode.Enabled = True

@@ -39,7 +39,7 @@ Public Class RandomHouse
         Dim ModelThis As New Sapwoodnet.house
         ' The file is reloaded on every call, so each variant starts from the nominal values
         ' rather than from the previous variant. Nothing is returned if loading fails.
-        If LoadHouseSap(Nfname, ModelThis) = False Then MessageBox.Show("Fail to load Norminal structure! output noting") : Return Nothing
+        If ModelThis.LoadfromSap(Nfname) = False Then MessageBox.Show("Fail to load Norminal structure! output noting") : Return Nothing
         story = ModelThis.story
         For i = 1 To story
             WallNo = ModelThis.get_WallNo(i)

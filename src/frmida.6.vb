@@ -67,7 +67,7 @@ Partial Public Class FrmIDA
         nx = UBound(GMaxX, 1)
         ny = UBound(GMaxX, 2)
         Select Case SelectedModel
-            Case 0
+            Case 0, 3
                 fileNum.WriteLine()
                 fileNum.WriteLine("--------Displacement relative to Ground:")
                 fileNum.Write("No.")
@@ -75,8 +75,8 @@ Partial Public Class FrmIDA
                 ' story by story, and a base group of six comes first when FPS elements exist. For
                 ' example, two stories with FPS give 6 + 2 * 6 = 18 columns, so GMaxX needs a
                 ' first bound of 17.
-                If mymodel0.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
-                For i = 1 To mymodel0.StoryNumber
+                If HouseModel.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
+                For i = 1 To HouseModel.StoryNumber
                     fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Z" + CStr(i) + "        " + vbTab + "alpha" + CStr(i) + "     " + vbTab + "beta" + CStr(i) + "      " + vbTab + "R" + CStr(i) + "         ")
                 Next i
                 fileNum.Write(vbCrLf)
@@ -93,8 +93,8 @@ Partial Public Class FrmIDA
                 fileNum.WriteLine()
                 fileNum.WriteLine("--------Inter-stroy displacement:")
                 fileNum.Write("No.")
-                If mymodel0.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
-                For i = 1 To mymodel0.StoryNumber
+                If HouseModel.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
+                For i = 1 To HouseModel.StoryNumber
                     fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Z" + CStr(i) + "        " + vbTab + "alpha" + CStr(i) + "     " + vbTab + "beta" + CStr(i) + "      " + vbTab + "R" + CStr(i) + "         ")
                 Next i
                 fileNum.Write(vbCrLf)
@@ -109,8 +109,8 @@ Partial Public Class FrmIDA
                 fileNum.WriteLine()
                 fileNum.WriteLine("--------Story reaction force:")
                 fileNum.Write("No.")
-                If mymodel0.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
-                For i = 1 To mymodel0.StoryNumber
+                If HouseModel.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
+                For i = 1 To HouseModel.StoryNumber
                     fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Z" + CStr(i) + "        " + vbTab + "alpha" + CStr(i) + "     " + vbTab + "beta" + CStr(i) + "      " + vbTab + "R" + CStr(i) + "         ")
                 Next i
                 fileNum.Write(vbCrLf)
@@ -125,8 +125,8 @@ Partial Public Class FrmIDA
                 fileNum.WriteLine()
                 fileNum.WriteLine("--------Story Acceleration:")
                 fileNum.Write("No.")
-                If mymodel0.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
-                For i = 1 To mymodel0.StoryNumber
+                If HouseModel.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
+                For i = 1 To HouseModel.StoryNumber
                     fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Z" + CStr(i) + "        " + vbTab + "alpha" + CStr(i) + "     " + vbTab + "beta" + CStr(i) + "      " + vbTab + "R" + CStr(i) + "         ")
                 Next i
                 fileNum.Write(vbCrLf)
@@ -143,8 +143,8 @@ Partial Public Class FrmIDA
                 ' stands.
                 fileNum.WriteLine("--------Story acceleration averaged over" + adt.ToString + " sec:")
                 fileNum.Write("No.")
-                If mymodel0.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
-                For i = 1 To mymodel0.StoryNumber
+                If HouseModel.haveFPS = True Then fileNum.Write(vbTab + "X-base    " + vbTab + "Y-base    " + vbTab + "Z-base    " + vbTab + "alpha-base" + vbTab + "beta-base " + vbTab + "R-base    ")
+                For i = 1 To HouseModel.StoryNumber
                     fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Z" + CStr(i) + "        " + vbTab + "alpha" + CStr(i) + "     " + vbTab + "beta" + CStr(i) + "      " + vbTab + "R" + CStr(i) + "         ")
                 Next i
                 fileNum.Write(vbCrLf)
@@ -345,7 +345,7 @@ Partial Public Class FrmIDA
                     Next i
                     fileNum.Write(vbCrLf)
                 Next countel
-            ' A SelectedModel other than 0, 1 or 2 ends the method after the message, and the
+            ' A SelectedModel other than 0 to 3 ends the method after the message, and the
             ' completion message is never shown.
             Case Else
                 MessageBox.Show("No model detected!", "error")
@@ -357,7 +357,7 @@ Partial Public Class FrmIDA
         fileNum.WriteLine("------------Local results---------------")
         fileNum.WriteLine()
         Select Case SelectedModel
-            Case 0
+            Case 0, 3
                 ' The local section resets nx and ny from its own arrays. At this point they still
                 ' hold the global-array bounds.
                 nx = UBound(LMaxX, 1)
@@ -376,8 +376,8 @@ Partial Public Class FrmIDA
                 ' first, then story 2's, and so on. With Wallno(1) = 3 and Wallno(2) = 2, St2-W1
                 ' reads row 3. LMaxX and LMaxF therefore need at least the sum of Wallno rows.
                 counti = 0
-                For county = 1 To mymodel0.StoryNumber
-                    For i = 1 To mymodel0.Wallno(county)
+                For county = 1 To HouseModel.StoryNumber
+                    For i = 1 To HouseModel.Wallno(county)
                         fileNum.Write("St" + CStr(county) + "-W" + CStr(i))
                         For j = 0 To ny
                             fileNum.Write(vbTab + Format(LMaxX(counti, j), "e3"))
@@ -398,8 +398,8 @@ Partial Public Class FrmIDA
                 ' counti must be reset before each table. Without the reset the force table would
                 ' continue from the last drift row.
                 counti = 0
-                For county = 1 To mymodel0.StoryNumber
-                    For i = 1 To mymodel0.Wallno(county)
+                For county = 1 To HouseModel.StoryNumber
+                    For i = 1 To HouseModel.Wallno(county)
                         fileNum.Write("St" + CStr(county) + "-W" + CStr(i))
                         For j = 0 To ny
                             fileNum.Write(vbTab + Format(LMaxF(counti, j), "e3"))
@@ -423,8 +423,8 @@ Partial Public Class FrmIDA
                 Next j
                 fileNum.Write(vbCrLf)
                 counti = 0
-                For county = 1 To mymodel0.StoryNumber
-                    For i = 1 To mymodel0.Holdno(county)
+                For county = 1 To HouseModel.StoryNumber
+                    For i = 1 To HouseModel.Holdno(county)
                         fileNum.Write("St" + CStr(county) + "-H" + CStr(i))
                         For j = 0 To ny
                             fileNum.Write(vbTab + Format(LMaxXH(counti, j), "e3"))
@@ -443,8 +443,8 @@ Partial Public Class FrmIDA
                 Next j
                 fileNum.Write(vbCrLf)
                 counti = 0
-                For county = 1 To mymodel0.StoryNumber
-                    For i = 1 To mymodel0.Holdno(county)
+                For county = 1 To HouseModel.StoryNumber
+                    For i = 1 To HouseModel.Holdno(county)
                         fileNum.Write("St" + CStr(county) + "-H" + CStr(i))
                         For j = 0 To ny
                             fileNum.Write(vbTab + Format(LMaxFH(counti, j), "e3"))
@@ -457,7 +457,7 @@ Partial Public Class FrmIDA
 
                 ' The FPS table is written only for model 0 and only when that model has FPS
                 ' elements.
-                If mymodel0.haveFPS = True Then
+                If HouseModel.haveFPS = True Then
                     ' FPS_Y, FPS_FX and FPS_FY are read with FPS_X's bounds, so all four arrays
                     ' need the same shape. Each element contributes four adjacent columns in the
                     ' order X, Y, Fx, Fy.
@@ -466,7 +466,7 @@ Partial Public Class FrmIDA
                     fileNum.WriteLine()
                     fileNum.WriteLine("Response of each FPS element:")
                     fileNum.Write("No.")
-                    For i = 1 To mymodel0.FPSnumber
+                    For i = 1 To HouseModel.FPSnumber
                         fileNum.Write(vbTab + "X" + CStr(i) + "        " + vbTab + "Y" + CStr(i) + "        " + vbTab + "Fx" + CStr(i) + "        " + vbTab + "Fy" + CStr(i) + "        ")
                     Next i
                     fileNum.Write(vbCrLf)

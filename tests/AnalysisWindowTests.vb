@@ -23,4 +23,21 @@ Public Class AnalysisWindowTests
             Assert.True(File.Exists(PubSpace.CurrentPath & "run1.hys"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EqExcitationOfAHouseAfterAShearBuildingShowsTheWallChoiceAgain()
+        LoadWorkSpace({LoadHouse("house1.sap")}, {LoadSbldFile("sbld2.sbd")})
+        Dim record As String = WriteRecord(200, 0.01F, Sine(0.3, 2), Sine(0.2, 3))
+        Using boxes As New MessageBoxes, f As New FrmSingleEq
+            f.Show()
+            LoadRecordInto(f, record)
+            For Each model As Integer In {1, 0}
+                f.ComboBoxStructure.SelectedIndex = model
+                Click(f.Button1)
+                Click(f.ButtonAnalysis)
+            Next
+            f.TabControlSingleEq.SelectedTab = f.TabPageResults
+            Assert.True(f.RB_wall.Visible)
+        End Using
+    End Sub
 End Class

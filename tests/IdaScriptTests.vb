@@ -29,6 +29,30 @@ Public Class IdaScriptTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A house with a wall stack runs as Model21, whose results the views and the report share with
+    ''' Model20.
+    ''' </summary>
+    <Fact>
+    Public Sub IdaOfAWallStackHouseShowsAndWritesItsDrifts()
+        LoadWorkSpace({LoadHouse("house2s.sap")}, {})
+        Using boxes As New MessageBoxes, f As New FrmIDA
+            RunIda(f, 0, WriteRecord(300, 0.01F, Sine(0.3, 2), Sine(0.3, 3)))
+            Dim model As Model21 = GetField(f, "mymodel3")
+            f.ComboBoxStory.SelectedIndex = 0
+            f.ComboBoxDof.SelectedIndex = 6
+            Dim last() As String = f.RTResult.Lines.Where(Function(l) l.Trim() <> "").Last().Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.True(model.GetGlobalMaxDX(0) > 0)
+            Assert.Equal(model.GetGlobalMaxDX(0), CSng(last(3)), 3)
+            f.RBWall.Checked = True
+            f.ComboBoxStory.SelectedIndex = 1
+            Assert.Equal(4, f.ComboBoxElement.Items.Count)
+            f.TextBoxModelName.Text = "ida21"
+            Click(f.ButtonToFile)
+            Assert.Contains(Format(model.GetWallMaxX(2, 4), "e3"), File.ReadAllText(PubSpace.CurrentPath & "ida21.IDA"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub IdaOfAShearBuildingWritesItsStoreyDrifts()
         LoadWorkSpace({}, {LoadSbldFile("sbld2.sbd")})

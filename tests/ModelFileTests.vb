@@ -36,20 +36,23 @@ Public Class ModelFileTests
 
     <Fact>
     Public Sub LoadModelReadsASapHouseAsAddModelDoes()
-        Dim viaAdd As house = LoadHouse("house1.sap")
-        Dim viaLoad As New house
-        Assert.True(LoadHouseSap(DataFile("house1.sap"), viaLoad))
-        Assert.Equal(viaAdd.story, viaLoad.story)
-        Assert.Equal(viaAdd.get_WallNo(1), viaLoad.get_WallNo(1))
-        For w As Integer = 1 To 2
-            Assert.Equal(viaAdd.getwalltype(1, w), viaLoad.getwalltype(1, w))
-            Assert.Equal(viaAdd.getwalllocx(1, w), viaLoad.getwalllocx(1, w))
-            For p As Integer = 1 To 3
-                Assert.Equal(viaAdd.getwallparameter(1, w, p), viaLoad.getwallparameter(1, w, p))
+        LoadWorkSpace({}, {})
+        Using boxes As New MessageBoxes
+            boxes.FileName = DataFile("house2h.sap")
+            FrmMain.DefInstance.MenuItem5.PerformClick()
+            Click(FrmMain.DefInstance.ButtonAdd)
+        End Using
+        Assert.Equal(2, PubSpace.NumberofHouse)
+        Dim viaLoad As house = PubSpace.HouseRecord(0), viaAdd As house = PubSpace.HouseRecord(1)
+        Assert.Equal(4, viaLoad.FPSnumber)
+        Assert.Equal(240.0!, viaLoad.get_HoldLocX(1, 2))
+        For st As Integer = 1 To 2
+            For h As Integer = 1 To 2
+                Assert.Equal(viaAdd.get_HoldLocX(st, h), viaLoad.get_HoldLocX(st, h))
+                Assert.Equal(viaAdd.get_HoldLocY(st, h), viaLoad.get_HoldLocY(st, h))
+                Assert.Equal(viaAdd.get_HoldK(st, h), viaLoad.get_HoldK(st, h))
             Next
         Next
-        Assert.Equal(viaAdd.GetStMass(1), viaLoad.GetStMass(1))
-        Assert.Equal(viaAdd.get_Cx(1), viaLoad.get_Cx(1))
     End Sub
 
     <Fact>
