@@ -24,10 +24,11 @@ Friend Class MessageBoxes
             If FileName IsNot Nothing AndAlso f.GetType().FullName.Contains("CommonDialog") Then
                 ' Mono's file dialog is a form; its file-name box is the plain combo box one can type in.
                 Dim controls As New List(Of Control)({f})
-                For i As Integer = 0 To Integer.MaxValue
-                    If i >= controls.Count Then Exit For
+                Dim i As Integer = 0
+                While i < controls.Count
                     controls.AddRange(controls(i).Controls.Cast(Of Control)())
-                Next
+                    i += 1
+                End While
                 controls.First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
                 CType(controls.First(Function(c) TypeOf c Is Button AndAlso c.Text = "Open"), Button).PerformClick()
                 Exit For
