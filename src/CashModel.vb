@@ -303,9 +303,13 @@ Public Class CashModel
                 high_x1, high_y1, high_x2, high_y2)
             myDeviceContext.DrawEllipse(myRedPen, high_x1, high_y1, 5, 5)
         End If
-        ' The bitmap stays referenced by the PictureBox; only the Graphics is released here.
+        ' The bitmap stays referenced by the PictureBox; the previous image, the Graphics and the pens are released here.
+        Dim oldImage As Image = picbox.Image
         picbox.Image = OffscreenBitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         myDeviceContext.Dispose()
+        myBlackPen.Dispose()
+        myRedPen.Dispose()
 
     End Sub
     Public Sub PlotNailX(ByVal id As Integer, ByRef pbox As PictureBox)
