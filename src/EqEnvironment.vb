@@ -62,6 +62,7 @@ Public Class EqEnvironment
         ' When this returns, the fields read above have already been replaced.
         If UBound(HazardI) <> UBound(HazardPE) Then
             System.Windows.Forms.MessageBox.Show("Hazard curve error! I and PE length differ!")
+            fstream.Close()
             Return (False)
         End If
         ' the duration and occurrence in t year
@@ -127,6 +128,7 @@ Public Class EqEnvironment
         For i As Integer = 0 To n
             EqRecord(i) = record(i)
         Next i
+        Neq = n + 1
     End Sub
     ' The hazard intensity related functions
     Public Function GetHazardI() As Single()
