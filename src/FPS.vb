@@ -116,12 +116,13 @@ Public Class FPS
                 Ky = K0
             Else
                 ' if we exceed the yield distance, check if reversal condition
-                If deltaX * Pvx < 0 And deltaY * Pvy < 0 Or velTemp = 0 Then
+                If (deltaX * Pvx < 0 Or deltaX = 0 And Pvx = 0) And (deltaY * Pvy < 0 Or deltaY = 0 And Pvy = 0) Or velTemp = 0 Then
                     ' we have a reversal state; set the new position (x0,y0)
                     X0 = cuX
                     Y0 = cuY
-                    ' Reached when both direction components flipped sign against the previous
-                    ' step, or when the velocity is zero, because And binds tighter than Or.
+                    ' Reached when every direction component flipped sign against the previous
+                    ' step (a component that is zero in both steps counts as flipped), or when
+                    ' the velocity is zero, because And binds tighter than Or.
                     ' The force restarts from the pendulum term alone.
                     Fx = Math.Abs(Fz) / R * cuX
                     Fy = Math.Abs(Fz) / R * cuY
@@ -243,7 +244,7 @@ Public Class FPS
         myColor = New Pen(Color.SkyBlue)
 
         ' Get the pointer of the record array and the record length
-        nrecord = UBound(Record, 2)
+        nrecord = UBound(Record, 2) - 1
         ' Loop for all steps
         ReDim dx(nrecord)
         ReDim fs(nrecord)
@@ -268,7 +269,7 @@ Public Class FPS
         myColor = New Pen(Color.SkyBlue)
 
         ' Get the pointer of the record array and the record length
-        nrecord = UBound(Record, 2)
+        nrecord = UBound(Record, 2) - 1
         ' Loop for all steps
         ReDim dyArr(nrecord)
         ReDim fs(nrecord)
@@ -294,7 +295,7 @@ Public Class FPS
         myColor = New Pen(Color.SkyBlue)
 
         ' Get the pointer of the record array and the record length
-        nrecord = UBound(Record, 2)
+        nrecord = UBound(Record, 2) - 1
         ' Loop for all steps
         ReDim dx(nrecord)
         ReDim dyArr(nrecord)
@@ -319,7 +320,7 @@ Public Class FPS
         myColor = New Pen(Color.SkyBlue)
 
         ' Get the pointer of the record array and the record length
-        nrecord = UBound(Record, 2)
+        nrecord = UBound(Record, 2) - 1
         ' Loop for all steps
         ReDim fxArr(nrecord)
         ReDim fyArr(nrecord)
