@@ -79,11 +79,15 @@ Public Class Form1
         Dim displace() As Single
         Dim i As Integer
         i = 0
-        While IsNumeric(RichTBProtocol.Lines(i)) And i <= k - 1
+        While i <= k AndAlso IsNumeric(RichTBProtocol.Lines(i))
             ReDim Preserve py(i)
             py(i) = CSng(RichTBProtocol.Lines(i))
             i = i + 1
         End While
+        If i < 2 Then
+            MessageBox.Show("Enter at least two protocol values!")
+            Exit Sub
+        End If
 
         ' fy, ky and windowDspc hold one element fewer than displace. Each update pairs a point
         ' with the increment to the next point, so the last point only supplies an increment. For
@@ -201,6 +205,7 @@ Public Class Form1
 
             ' The first line is the wall count. Each later line holds at least three fields, and
             ' an optional fourth goes to wbl.
+            Try
             ret = fileinput.ReadLine
             If IsNumeric(ret) Then
                 wbnail = CInt(ret)
@@ -228,10 +233,12 @@ Public Class Form1
                 Next
                 fileoutput.WriteLine()
             Next
-            fileinput.Close()
-            fileoutput.Close()
-            fileinput = Nothing
-            fileoutput = Nothing
+            Finally
+                fileinput.Close()
+                fileoutput.Close()
+                fileinput = Nothing
+                fileoutput = Nothing
+            End Try
             MessageBox.Show("output parameter file saved to " & CurrentPath & outfilename & ".txt")
         End If
 
@@ -386,14 +393,19 @@ Public Class Form1
 
             'draw 2 small window with earthquake history in BCD unit, in small units
             'find the max values, line style for now, simplified setting of scale and unit
-            PictureBoxAx.CreateGraphics.Clear(Drawing.Color.Black)
-            PictureBoxAy.CreateGraphics.Clear(Drawing.Color.Black)
+            Using g As Drawing.Graphics = PictureBoxAx.CreateGraphics
+                g.Clear(Drawing.Color.Black)
+            End Using
+            Using g As Drawing.Graphics = PictureBoxAy.CreateGraphics
+                g.Clear(Drawing.Color.Black)
+            End Using
 
             mypen = New Pen(Drawing.Color.Yellow)
             ' The x range runs five steps past the last sample, and the y range is 5% wider than
             ' the peak. For example, a peak of 0.4 gives -0.42 to 0.42.
             LpPlot(PictureBoxAx, mypen, EQt, EQax, 0, EQt(nt) + EQdt * 5, CSng(-1.05 * maxEQax), CSng(1.05 * maxEQax))
             LpPlot(PictureBoxAy, mypen, EQt, EQay, 0, EQt(nt) + EQdt * 5, CSng(-1.05 * maxEQay), CSng(1.05 * maxEQay))
+            mypen.Dispose()
 
             LabelEqInfo.Text = "General Info: EQ Dt=" & Format(EQdt, "e2") & _
                 ", Duriation=" & EQt(nt) & _
@@ -477,6 +489,7 @@ Public Class Form1
             fileoutput = New IO.StreamWriter(CurrentPath & outfilename & ".txt")
 
 
+            Try
             ret = fileinput.ReadLine
             If IsNumeric(ret) Then
                 numOfwall = CInt(ret)
@@ -506,10 +519,12 @@ Public Class Form1
                 Next
                 fileoutput.WriteLine()
             Next
-            fileinput.Close()
-            fileoutput.Close()
-            fileinput = Nothing
-            fileoutput = Nothing
+            Finally
+                fileinput.Close()
+                fileoutput.Close()
+                fileinput = Nothing
+                fileoutput = Nothing
+            End Try
             MessageBox.Show("output parameter file saved to " & CurrentPath & outfilename & ".txt")
         End If
     End Sub
