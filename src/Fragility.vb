@@ -458,7 +458,7 @@ Public Class Fragility
 
         ' Assigning to the function name sets the return value, so any early exit returns False.
         Load = False
-        Dim sr As New IO.StreamReader(fname, False)
+        Using sr As New IO.StreamReader(fname, False)
 
         linetext = sr.ReadLine() : newname = linetext 'name of fragility
         '          Xmin(0) Xmax(1) nrowX(2)
@@ -578,7 +578,7 @@ Public Class Fragility
         Next
 
         Load = True
-        sr.Close() : sr = Nothing
+        End Using
     End Function
 
     ''' <summary>
