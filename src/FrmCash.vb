@@ -44,7 +44,7 @@ Public Class FrmCash
 
         If OpFileDiaCash.ShowDialog = DialogResult.OK Then
             datafile = OpFileDiaCash.FileName
-            Dim sr As System.IO.StreamReader = New System.IO.StreamReader(datafile, False)
+            Using sr As System.IO.StreamReader = New System.IO.StreamReader(datafile, False)
             tempstr = sr.ReadLine()
             Dim j As Integer = 1
             maxDx = 0
@@ -75,6 +75,7 @@ Public Class FrmCash
 
             LabProtInfo.Text = "Info: MaxX=" & Format(Xmax, "f2") & ", Max Dx=" & Format(maxDx, "e2") & "."
             Pload = True
+            End Using
         End If
 
     End Sub
@@ -89,14 +90,17 @@ Public Class FrmCash
         If OpFileDiaCash.ShowDialog = DialogResult.OK Then
             datafile = OpFileDiaCash.FileName
             mywallmodel = New CashModel
+            ButtonWplotM.Enabled = False
 
             ' mywallmodel is replaced before loading, so a failed load leaves a new model that was
-            ' never initialized, while Wload keeps its old value.
+            ' never initialized, and Wload and the plot buttons are cleared.
             If (LoadCashScript(datafile, mywall)) Then
                 mywallmodel.initialize(mywall)
                 mywallmodel.plotWall(PicBoxWall, mywall.GetIdof, -1)
             Else
                 MessageBox.Show("Fail to load wall, check data file.")
+                Wload = False
+                ButtonWplotI.Enabled = False
                 Exit Sub
             End If
 
