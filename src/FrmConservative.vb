@@ -50,6 +50,7 @@ Public Class FrmConservative
 
         ' UBound is the count minus one, so this check demands one mass per storey.
         If UBound(mass) <> st - 1 Then
+            setmassOK = False
             MessageBox.Show("The mass vector must match the number of story!", "Error")
             Exit Sub
         End If
@@ -82,6 +83,7 @@ Public Class FrmConservative
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Buttonreset.Click
         tempSbld = Nothing
+        setmassOK = False
         TreeView1.Nodes.Clear()
         Connumber.Text = ""
     End Sub
@@ -131,12 +133,15 @@ Public Class FrmConservative
         ' constant step.
         eqdt = eqt(10) - eqt(9)
 
-        Pictureboxeq.CreateGraphics.Clear(Color.Black)
-        Dim mypen As New System.Drawing.Pen(Color.Yellow)
+        Using g As System.Drawing.Graphics = Pictureboxeq.CreateGraphics
+            g.Clear(Color.Black)
+        End Using
+        Using mypen As New System.Drawing.Pen(Color.Yellow)
 
-        ' The x range runs five steps past the last sample, and the y range adds a 5% margin over
-        ' the x peak.
-        LpPlot(Pictureboxeq, mypen, eqt, eqax, 0, eqt(N) + eqdt * 5, -1.05 * maxeqax, 1.05 * maxeqax)
+            ' The x range runs five steps past the last sample, and the y range adds a 5% margin over
+            ' the x peak.
+            LpPlot(Pictureboxeq, mypen, eqt, eqax, 0, eqt(N) + eqdt * 5, -1.05 * maxeqax, 1.05 * maxeqax)
+        End Using
 
         Labeleq.Text = GetFilename(OpenFileeq.FileName)
         seteqOK = True
