@@ -58,14 +58,21 @@ Partial Public Class FrmIDA
 
             ' Clear each box first so the trace of a previously loaded record does not remain
             ' under the new one.
-            PictureBoxAx.CreateGraphics.Clear(Color.Black)
-            PictureBoxAy.CreateGraphics.Clear(Color.Black)
-            PictureBoxAz.CreateGraphics.Clear(Color.Black)
+            Using g As System.Drawing.Graphics = PictureBoxAx.CreateGraphics
+                g.Clear(Color.Black)
+            End Using
+            Using g As System.Drawing.Graphics = PictureBoxAy.CreateGraphics
+                g.Clear(Color.Black)
+            End Using
+            Using g As System.Drawing.Graphics = PictureBoxAz.CreateGraphics
+                g.Clear(Color.Black)
+            End Using
 
             myPen = New System.Drawing.Pen(Color.Yellow)
             LpSimplePlot(PictureBoxAx, myPen, EQt, EQax)
             LpSimplePlot(PictureBoxAy, myPen, EQt, EQay)
             LpSimplePlot(PictureBoxAz, myPen, EQt, EQaz)
+            myPen.Dispose()
             LabelEqinfo.Text = "General Info: Record time interval=" & Format(EQdt, "e2") & "(sec), Duriation=" & EQduration & "(sec)" & vbCrLf & "               PGA(g): X(" & maxEQax & "), Y(" & maxEQay & "), Z(" & maxEQaz & ")."
             Eqloaded = True
         End If
@@ -223,7 +230,7 @@ Partial Public Class FrmIDA
     Private Sub ButtonRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonRemove.Click
         ' Removes the selected items one at a time until none are left selected.
         Do While ListBoxA.SelectedItems.Count > 0
-            ListBoxA.Items.Remove(ListBoxA.SelectedItem)
+            ListBoxA.Items.RemoveAt(ListBoxA.SelectedIndex)
         Loop
     End Sub
 End Class
