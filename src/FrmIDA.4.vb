@@ -44,7 +44,12 @@ Partial Public Class FrmIDA
             ' / Timestep. For EQdt = 0.02 and Timestep = 0.005 it gives 1 + 4 = 5. Any Timestep
             ' larger than EQdt gives 1. Fix already yields a whole number, so the conversion to
             ' Integer loses nothing.
-            EQstep = 1.0! + Fix(EQdt / CSng(ComboBoxTimestep.Text))
+            Dim StepRatio As Double = Fix(EQdt / CSng(ComboBoxTimestep.Text))
+            If Not (Abs(StepRatio) < Integer.MaxValue) Then
+                MessageBox.Show("Input a valid Timestep!", "Try again")
+                Exit Sub
+            End If
+            EQstep = 1.0! + StepRatio
             ' A negative Timestep makes the quotient negative; this floor keeps at least one
             ' sub-step.
             If EQstep < 1 Then EQstep = 1
