@@ -69,6 +69,7 @@ Partial Public Class FrmIDA
 
 				' The FPS checkbox is hidden for houses with no FPS.
 				If HouseRecord(modelNo - 1).FPSnumber = 0 Then
+					CheckBoxFPS.Checked = False
 					CheckBoxFPS.Visible = False
 					CheckBoxFPS.Enabled = False
 				Else
