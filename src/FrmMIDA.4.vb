@@ -22,10 +22,14 @@ Partial Public Class FrmMIDA
         End If
 
         Dim Dt As Single
-        ' IsNumeric accepts zero and negative values here. Dt must still be positive for accTn
-        ' further down.
+        ' IsNumeric accepts zero and negative values, so they are refused here. accTn further down
+        ' needs a positive Dt.
         If IsNumeric(ComboBoxTstep.Text) Then
             Dt = CSng(ComboBoxTstep.Text)
+            If Dt <= 0 Then
+                MessageBox.Show("Time step must be greater than zero!", "Error")
+                Exit Sub
+            End If
         Else
             MessageBox.Show("Time step is not a number!", "Error")
             Exit Sub
