@@ -22,7 +22,7 @@ Public Class FrmSdofPush
 
         If OpFileDiaPush.ShowDialog = DialogResult.OK Then
             Dim readfile As String = OpFileDiaPush.FileName
-            Dim sread As New IO.StreamReader(readfile, False)
+            Using sread As New IO.StreamReader(readfile, False)
             Dim strTest As String = sread.ReadLine
             Dim i As Integer = 1
             Dim maxdiff As Single = 0
@@ -49,6 +49,7 @@ Public Class FrmSdofPush
             Labelinfo.Text = "Info: The protocol maximum is " & Format(Pmax, "f2") & ", the maximum step is " & Format(maxdiff, "e2") & "."
 
             Pload = True
+            End Using
         End If
 
     End Sub
