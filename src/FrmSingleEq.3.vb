@@ -76,9 +76,15 @@ Partial Public Class FrmSingleEq
             maxEQaz = myEqstatus(3)
             EQdt = myEqstatus(7)
             tmax = myEqstatus(0)
-            PictureBoxAx.CreateGraphics.Clear(System.Drawing.Color.Black)
-            PictureBoxAy.CreateGraphics.Clear(System.Drawing.Color.Black)
-            PictureBoxAz.CreateGraphics.Clear(System.Drawing.Color.Black)
+            Using gAx As System.Drawing.Graphics = PictureBoxAx.CreateGraphics
+                gAx.Clear(System.Drawing.Color.Black)
+            End Using
+            Using gAy As System.Drawing.Graphics = PictureBoxAy.CreateGraphics
+                gAy.Clear(System.Drawing.Color.Black)
+            End Using
+            Using gAz As System.Drawing.Graphics = PictureBoxAz.CreateGraphics
+                gAz.Clear(System.Drawing.Color.Black)
+            End Using
 
             myPen = New Pen(Color.Yellow)
 
@@ -87,6 +93,7 @@ Partial Public Class FrmSingleEq
             Call LpSimplePlot(PictureBoxAy, myPen, EQt, EQay)
 
             Call LpSimplePlot(PictureBoxAz, myPen, EQt, EQaz)
+            myPen.Dispose()
 
             ' "e2" prints the time step in exponential form with two decimals.
             LabelEqInfo.Text = "General Info: Record time interval=" & Format(EQdt, "e2") & "(sec), " & "Duriation=" & tmax & "(sec)" & vbCrLf & _
