@@ -37,7 +37,7 @@ Partial Public Class FrmSingleEq
         '*** Exit if time step is not a number.
         Dim i, isize As Integer
         Dim scaleXa(), scaleYa(), scaleZa() As Single
-        If IsNumeric(ComboBoxTimestep.Text) Then
+        If IsNumeric(ComboBoxTimestep.Text) AndAlso CSng(ComboBoxTimestep.Text) <> 0 Then
             ' isize is 1 plus the whole number of timesteps that fit in one record step. For
             ' example, EQdt 0.02 and a timestep of 0.008 give 1 + Fix(2.5) = 3.
             isize = CInt(1 + Fix(EQdt / CSng(ComboBoxTimestep.Text)))
@@ -416,6 +416,7 @@ Partial Public Class FrmSingleEq
         Else
             out_PGAx(0) = ScaleXmax
             out_PGAy(0) = ScaleYmax
+            out_PGAz(0) = ScaleZmax
             If IsNumeric(TextBoxPgaX.Text) Then out_SAx(0) = CSng(TextBoxPgaX.Text) Else out_SAx(0) = 0
             If IsNumeric(TextBoxPgaY.Text) Then out_SAy(0) = CSng(TextBoxPgaY.Text) Else out_SAy(0) = 0
             If IsNumeric(TextBoxPgaZ.Text) Then out_SAz(0) = CSng(TextBoxPgaZ.Text) Else out_SAz(0) = 0
