@@ -23,7 +23,7 @@ Partial Public Class FrmSingleEq
         Dim LEfactor As Integer
         Dim Aday() As Single, Bday() As Single, Cday() As Single
         Dim Ave_dt As Single, i As Integer, facN As Integer
-        If IsNumeric(ComboBoxTimestep.Text) Then
+        If IsNumeric(ComboBoxTimestep.Text) AndAlso CSng(ComboBoxTimestep.Text) <> 0 Then
             ' The record is split into LEfactor sub-steps per sample: a record step of 0.02 s with
             ' a 0.005 s analysis step gives 4. A requested step larger than the record step
             ' truncates to 0 and is raised to 1.
@@ -173,6 +173,7 @@ Partial Public Class FrmSingleEq
 
             Case Else
                 MessageBox.Show("Choose a model first!", "No model assigned")
+                Exit Sub
         End Select
 
         PictureBoxGlobal.Refresh()
@@ -250,6 +251,8 @@ Partial Public Class FrmSingleEq
         If FragID < 0 Then MessageBox.Show("Select Fragility ID first!") : Exit Sub
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             If myFrag(FragID).load(OpenFileDialog1.FileName) = False Then MessageBox.Show("Fail to load Fragility file") : Exit Sub
+        Else
+            Exit Sub
         End If
 
         FragName(FragID) = myFrag(FragID).Fname
@@ -307,6 +310,7 @@ Partial Public Class FrmSingleEq
             End If
             ' The FPS option is offered only when the house defines FPS units.
             If HouseRecord(modelNo - 1).FPSnumber = 0 Then
+                CheckBoxFPS.Checked = False
                 CheckBoxFPS.Visible = False
                 CheckBoxFPS.Enabled = False
             Else
