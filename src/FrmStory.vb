@@ -426,8 +426,17 @@ Partial Public Class FrmStory
             gs1.DrawLine(Bpen1, CentreX, 0, CentreX, PicH)
             ' The Graphics object is disposed after drawing, while the bitmap stays in use as the
             ' picture box image.
+            Dim OldImage As Image = Me.PicBox.Image
             Me.PicBox.Image = bm1
+            If OldImage IsNot Nothing Then OldImage.Dispose()
             gs1.Dispose()
+            pen2.Dispose()
+            Rpen.Dispose()
+            bpen.Dispose()
+            Bpen1.Dispose()
+            DrawPen.Dispose()
+            FontDraw.Dispose()
+            BrushDraw.Dispose()
         End If
     End Sub
 
