@@ -84,6 +84,8 @@ Public Class FrmVH
                 MessageBox.Show("Fail to load Fragility file")
                 Exit Sub
             End If
+        Else
+            Exit Sub
         End If
         FragName(FragIndex) = myFrag(FragIndex).Fname
         fragOK = True
@@ -130,7 +132,7 @@ Public Class FrmVH
     Private Sub ComboBox4_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox4.SelectedIndexChanged
         If (CheckBoxLog.Checked = True) Then
             ' When logging is on, the log count is kept no larger than the sample count.
-            If CInt(TextBox9.Text) > CInt(ComboBox4.Text) Then
+            If IsNumeric(TextBox9.Text) AndAlso CInt(TextBox9.Text) > CInt(ComboBox4.Text) Then
                 TextBox9.Text = ComboBox4.Text
             End If
         End If
@@ -319,6 +321,7 @@ Public Class FrmVH
         TheFrame = New Full3Dof
         ThisStructure = New house
         logstream = New IO.StreamWriter(CurrentPath & OutName & ".Log", False)
+        Try
 
         '--Create a tmp dataset from the loss analysis structures.
 
@@ -597,6 +600,10 @@ elim:
         oStream1 = Nothing
         logstream.Close()
         logstream = Nothing
+        Finally
+            If Not oStream1 Is Nothing Then oStream1.Close()
+            If Not logstream Is Nothing Then logstream.Close()
+        End Try
 
 
         MessageBox.Show("Loss analysis completed! Data sent to " & CurrentPath & OutName & ".LOS")
