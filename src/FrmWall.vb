@@ -168,9 +168,10 @@ Public Class FrmWall
                 mass = mass / Gravity
                 rmass = rmass / Gravity
             End If
-            ' If the first value parses as 0, the update stops with no message.
+            ' If the first value parses as 0, the update stops with a message.
             p = LineToArray1(TextBoxParameter.Text)
             If p(0) = 0 Then
+                MessageBox.Show("Parameters can not be 0, check your parameters", "Error")
                 Exit Sub
             End If
             ' Type is taken again from the combo here. An unselected combo (index -1) gives 0 and
@@ -334,6 +335,7 @@ Public Class FrmWall
             End If
             p = LineToArray1(TextBoxParameter.Text)
             If p(0) = 0 Then
+                MessageBox.Show("Parameters can not be 0, check your parameters", "Error")
                 Exit Sub
             End If
             type = ComboBoxType.SelectedIndex + 1
