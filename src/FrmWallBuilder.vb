@@ -343,6 +343,10 @@ Public Class FrmWallBuilder
                 MessageBox.Show("End location coordinates for nail row/column must be a number!")
                 Exit Sub
             End If
+            If Spacing = 0 Then
+                MessageBox.Show("Nail spacing for nail row/column must not be zero!")
+                Exit Sub
+            End If
             Select Case RowType
                 Case 1
                     ' Fix truncates toward zero, so the last nail may stop short of the end point.
@@ -462,6 +466,7 @@ Public Class FrmWallBuilder
         ' Before this point Nnailline is the index of the new row. Afterwards it equals the row
         ' count.
         Nnailline = Nnailline + 1
+        saved = False
         Me.ButtonSave.Enabled = True
     End Sub
 
@@ -496,6 +501,7 @@ Public Class FrmWallBuilder
             End If
         Next i
         Call LpPlotDot(pbox, colorSet, dotX, dotY, 4)
+        CType(colorSet, Pen).Dispose()
     End Sub
 
     ''' <summary>
@@ -523,12 +529,13 @@ Public Class FrmWallBuilder
         End If
 
         i = UBound(Nailline)
-        ' When only one row is left, only the counter is reset. The stale entry is dropped by the
-        ' next Add, which resizes the arrays to Nnailline + 1.
+        ' When only one row is left, the counter is reset and saving is disabled. The stale entry
+        ' is dropped by the next Add, which resizes the arrays to Nnailline + 1.
         If i = 0 Then
             Me.ListBox1.Items.Clear()
             lpClear(Me.PictureBox1)
             Nnailline = 0
+            Me.ButtonSave.Enabled = False
             Exit Sub
         End If
         ReDim tnailLine(i - 1), tnailTP(i - 1)
@@ -604,8 +611,13 @@ Public Class FrmWallBuilder
             l = lines(i)(4)
             PS = lines(i)(5)
             PL = lines(i)(8)
-            sx = (X2 - X1) / Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
-            sy = (Y2 - Y1) / Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
+            If X2 <> X1 Or Y2 <> Y1 Then
+                sx = (X2 - X1) / Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
+                sy = (Y2 - Y1) / Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2)
+            Else
+                sx = 1
+                sy = 1
+            End If
             ReDim Preserve nails(0)(k + PL - 1), nails(1)(k + PL - 1)
             For m = 1 To PL
                 nails(0)(k + m - 1) = X1 + (m - 1) * l * sx
