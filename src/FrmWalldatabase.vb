@@ -146,6 +146,7 @@ Public Class FrmWalldatabase
             Else
                 MessageBox.Show("number of walls must be a positive integer!")
                 ' On a non-numeric count, Nwall and the earlier wall arrays stay as they were.
+                myr.Close()
                 Exit Sub
             End If
 
@@ -164,8 +165,9 @@ Public Class FrmWalldatabase
                 ' UBound below 4 means fewer than the five needed fields.
                 If UBound(data) < 4 Then
                     MessageBox.Show("The data in the file is not right, check input format!")
-                    ' Rows read before this one are kept. Later entries stay 0, while Nwall keeps
-                    ' the new count.
+                    ' Rows read before this one are kept, and Nwall is cut to their count.
+                    Nwall = i - 1
+                    myr.Close()
                     Exit Sub
                 End If
                 ' The codes are passed to GetParameter unchanged, so they use the same 1-based
@@ -176,6 +178,7 @@ Public Class FrmWalldatabase
                 mywh(i - 1) = CInt(data(3))
                 mylen(i - 1) = data(4)
             Next 'i = 1 To Nwall
+            myr.Close()
             ButtonGen.Enabled = True
         End If
     End Sub
