@@ -1261,10 +1261,9 @@ Public Class Full6Dof
                     MaxDx(ic, 0) = Math.Max(MaxDx(ic, 0), CurrentX(ic, 0) - CurrentX(ic - 6, 0))
                     MinDx(ic, 0) = Math.Min(MinDx(ic, 0), CurrentX(ic, 0) - CurrentX(ic - 6, 0))
                 End If
-                ' These force extremes follow the node restoring force CurrentRF, while DofF above
-                ' stores the accumulated CurrentStF.
-                MaxF(ic, 0) = Math.Max(MaxF(ic, 0), CurrentRF(ic, 0))
-                MinF(ic, 0) = Math.Min(MinF(ic, 0), CurrentRF(ic, 0))
+                ' These force extremes follow the accumulated story force CurrentStF, as DofF above.
+                MaxF(ic, 0) = Math.Max(MaxF(ic, 0), CurrentStF(ic, 0))
+                MinF(ic, 0) = Math.Min(MinF(ic, 0), CurrentStF(ic, 0))
                 MaxV(ic, 0) = Math.Max(MaxV(ic, 0), CurrentV(ic, 0))
                 MinV(ic, 0) = Math.Min(MinV(ic, 0), CurrentV(ic, 0))
                 MaxA(ic, 0) = Math.Max(CurrentA(ic, 0), MaxA(ic, 0))
@@ -1808,7 +1807,7 @@ Public Class Full6Dof
         D0 = FunMultiple(Dr, M)
         Ev = EigPower(D0)
         For ist = 0 To UBound(Ev)
-            Ev(0) = Math.Sqrt(Ev(0)) * 2 * Math.PI
+            Ev(ist) = Math.Sqrt(Ev(ist)) * 2 * Math.PI
         Next
         Return Ev
     End Function
@@ -1989,7 +1988,7 @@ Public Class Full6Dof
         ' very flexible.
         Dim ist, Nst, it As Integer
         Nst = StoryNumber()
-        RecLength = RecordLength
+        Dim RecLength As Integer = RecordLength
         mystr1.Write(" Time (sec)  ")
         For ist = 1 To Nst
             mystr1.Write("Story" & ist & "   X             Y          Z           Alpha           Beta            Theta   ")
@@ -2026,7 +2025,7 @@ Public Class Full6Dof
         ' very flexible.
         Dim ist, Nst, Nw, iw, it As Integer
         Nst = StoryNumber()
-        RecLength = RecordLength
+        Dim RecLength As Integer = RecordLength
         For ist = 1 To Nst
             mystr2.WriteLine("the walls in story-" & ist)
             Nw = Myhouse.get_WallNo(ist)
