@@ -16,6 +16,7 @@ Public Class LossStructure
     Public Sub clear()
         ReDim ElementInfo(4, 0)
         ReDim ElementDescription(0)
+        MaximumLoss = 0
         Number = 0
         FragN = 0
     End Sub
@@ -136,8 +137,9 @@ Public Class LossStructure
             restyp(i - 1) = Temparray(2)
             id(i - 1) = Temparray(3)
             icost(i - 1) = Temparray(4)
-            If id(i - 1) > totn Then
+            If id(i - 1) > totn Or id(i - 1) < 1 Then
                 MessageBox.Show("Fragility ID exceeds total Fragility number! Element: " & i)
+                fid.Close()
                 Return False
             End If
             CostRatio(id(i - 1) - 1) = CostRatio(id(i - 1) - 1) + icost(i - 1)
@@ -173,14 +175,17 @@ Public Class LossStructure
         fid = New IO.StreamWriter(fname)
         m = Number
         totn = FragN
-        ' totn is the highest fragility ID, and each element's data line is followed by its
-        ' description.
+        ' totn is the highest fragility ID, and the data lines of all elements are followed by
+        ' their descriptions.
+        fid.WriteLine(name)
         fid.WriteLine(CStr(m) & " " & CStr(totn))
 
         For i = 1 To m
-            ' The cost is rounded by GetEcost before it is written in "e" notation.
-            s = CStr(GetEstory(i)) & " " & CStr(GetEwall(i)) & " " & CStr(GetEresp(i)) & " " & CStr(GetEfrag(i)) & " " & Format(GetEcost(i), "e")
+            ' The cost is written in "e" notation.
+            s = CStr(GetEstory(i)) & " " & CStr(GetEwall(i)) & " " & CStr(GetEresp(i)) & " " & CStr(GetEfrag(i)) & " " & Format(ElementInfo(4, i), "e")
             fid.WriteLine(s)
+        Next i
+        For i = 1 To m
             fid.WriteLine(ElementDescription(i))
         Next i
         bool = True
