@@ -524,7 +524,7 @@ Public Class Model20
                     yloc = Myhouse.getFPSlocy(n4)
                     dx = xloc - ax
                     dy = yloc - ay
-                    fps_h = 5
+                    fps_h = 10
                     'Force along X direction by k1
                     Kell(0, 0) = Kell(0, 0) + fps_kx
                     Kell(0, 4) = Kell(0, 4) + fps_kx * fps_h / 2
@@ -1462,8 +1462,8 @@ Public Class Model20
                         MinDx(nst, 0) = Math.Min(MinDx(nst, 0), CurrentX(nst, 0) - CurrentX(nst - 6, 0))
                     End If
 
-                    MaxF(nst, 0) = Math.Max(MaxF(nst, 0), CurrentRF(nst, 0))
-                    MinF(nst, 0) = Math.Min(MinF(nst, 0), CurrentRF(nst, 0))
+                    MaxF(nst, 0) = Math.Max(MaxF(nst, 0), CurrentStF(nst, 0))
+                    MinF(nst, 0) = Math.Min(MinF(nst, 0), CurrentStF(nst, 0))
 
                     MaxV(nst, 0) = Math.Max(MaxV(nst, 0), CurrentV(nst, 0))
                     MinV(nst, 0) = Math.Min(MinV(nst, 0), CurrentV(nst, 0))
@@ -1873,9 +1873,8 @@ Public Class Model20
                 mystr1.Write("Story" & n1 & "   X             Y          Z           Alpha           Beta            Theta   ")
             Next
             mystr1.WriteLine()
-            ' The loop bound depends on RecLength, which SaveHys and SaveHold overwrite with the
-            ' column count.
-            For n3 = 1 To RecLength - 1
+            ' The loop bound is RecLength, the last column index that AnalysisNB fills.
+            For n3 = 1 To RecLength
                 mystr1.Write(Format(TheTime(n3), "e4") & "   ")
                 For n1 = 1 To NHst1 'assume floor accel identical
                     mystr1.Write(Format(GetRecordX(6 * (n1 - 1), n3), "e6") + "  " + Format(GetRecordX(6 * (n1 - 1) + 1, n3), "e6") + "  " + Format(GetRecordX(6 * (n1 - 1) + 2, n3), "e6") + "  " + Format(GetRecordX(6 * (n1 - 1) + 3, n3), "e6") + "  " + Format(GetRecordX(6 * (n1 - 1) + 4, n3), "e6") + "  " + Format(GetRecordX(6 * (n1 - 1) + 5, n3), "e6") + "  ")
@@ -1892,7 +1891,7 @@ Public Class Model20
                 mystr1.Write("Story" & n1 & "  Fx             Fy           Fz          Mx          My           Mz   ")
             Next
             mystr1.WriteLine()
-            For n3 = 1 To RecLength - 1 'change to fit the array length
+            For n3 = 1 To RecLength 'change to fit the array length
                 mystr1.Write(Format(TheTime(n3), "e4") & "   ")
                 For n1 = 1 To NHst1 'assume floor accel identical
                     mystr1.Write(Format(GetRecordF(6 * (n1 - 1), n3), "e6") + "  " + Format(GetRecordF(6 * (n1 - 1) + 1, n3), "e6") + "  " + Format(GetRecordF(6 * (n1 - 1) + 2, n3), "e6") + "  " + Format(GetRecordF(6 * (n1 - 1) + 3, n3), "e6") + "  " + Format(GetRecordF(6 * (n1 - 1) + 4, n3), "e6") + "  " + Format(GetRecordF(6 * (n1 - 1) + 5, n3), "e6") + "  ")
@@ -2047,7 +2046,7 @@ Public Class Model20
             mystr.WriteLine("Note: If the specified time interval is smaller than the time interval of input excitation, the excitation time interval is used to calculate the average Accel.")
             mystr.WriteLine("Maximum story Average Accelerations---------------------------")
             mystr.WriteLine("Global Accel at story Centroids:(average)   Ax             Ay           Ar")
-            For n1 = 1 To nst
+            For n1 = 1 To nst + n2
                 mystr.WriteLine("Story--" & n1 & ": " & Format(GetGlobalAverageMaxA(6 * (n1 - 1)), "e6") + "  " + Format(GetGlobalAverageMaxA(6 * (n1 - 1) + 1), "e6") + "  " + Format(GetGlobalAverageMaxA(6 * (n1 - 1) + 2), "e6") + "  " + Format(GetGlobalAverageMaxA(6 * (n1 - 1) + 3), "e6") + "  " + Format(GetGlobalAverageMaxA(6 * (n1 - 1) + 4), "e6") + "  " + Format(GetGlobalAverageMaxA(6 * (n1 - 1) + 5), "e6"))
             Next
             'Calculate the damage index
@@ -2106,9 +2105,9 @@ Public Class Model20
             Dim ist, i, im, in1 As Integer
             Dim nst As Integer
             nst = StoryNumber()
-            ' This overwrites the field AnalysisNB extends. Afterwards RecLength is one more than
-            ' the last column index.
-            RecLength = RecordLength  'is an integer of total number of records+1
+            ' This local count shadows the field AnalysisNB extends. It is one more than the last
+            ' column index.
+            Dim RecLength As Integer = RecordLength  'is an integer of total number of records+1
             'Test whether the history of Element(0) is available
             If Element(0).GetNx < RecLength - 1 Then
                 mystr2.WriteLine("the Wall elements history was not recorded during analysis")
@@ -2199,9 +2198,9 @@ Public Class Model20
             Dim ist, i, im, in1 As Integer
             Dim nst As Integer
             nst = StoryNumber()
-            RecLength = RecordLength  'is an integer of total number of records+1
+            Dim RecLength As Integer = RecordLength  'is an integer of total number of records+1
             'Test whether the history of VElement(0) is available
-            If VElement(0).GetNx < RecLength - 1 Then
+            If VElement.Length > 0 AndAlso VElement(0).GetNx < RecLength - 1 Then
                 mystr2.WriteLine("the Holdown elements history was not recorded during analysis")
                 Exit Sub
             Else
@@ -2308,7 +2307,7 @@ Public Class Model20
                 ' Each story's drift limit uses the height of wall 1. Any story whose peak X or Y
                 ' drift exceeds it sets the house index to 1.
                 st = Myhouse.getwallHeight(a, 1)
-                disp = Math.Max(GetGlobalMaxDX((a - 1) * 6), GetGlobalMaxDX(((a - 1) * 6 + 1)))
+                disp = Math.Max(GetGlobalMaxDX((a - 1) * 6 + If(Nfps > 0, 6, 0)), GetGlobalMaxDX(((a - 1) * 6 + 1 + If(Nfps > 0, 6, 0))))
                 If disp > st * CollapseDrift Then
                     DI = 1
                 End If
