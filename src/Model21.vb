@@ -2197,8 +2197,8 @@ Public Class Model21
                     MinDx(a, 0) = Math.Min(MinDx(a, 0), CurrentX(a, 0) - CurrentX(a - Tmpx, 0))
                 End If
 
-                MaxF(a, 0) = Math.Max(MaxF(a, 0), CurrentRF(a, 0))
-                MinF(a, 0) = Math.Min(MinF(a, 0), CurrentRF(a, 0))
+                MaxF(a, 0) = Math.Max(MaxF(a, 0), CurrentStF(a, 0))
+                MinF(a, 0) = Math.Min(MinF(a, 0), CurrentStF(a, 0))
 
                 MaxV(a, 0) = Math.Max(MaxV(a, 0), CurrentV(a, 0))
                 MinV(a, 0) = Math.Min(MinV(a, 0), CurrentV(a, 0))
@@ -2571,12 +2571,13 @@ Public Class Model21
         Dim CordX As Single
         Dim CordY As Single
         Dim I1, Cum1, NofWall As Integer
+        Dim UnitDof As Integer = 6 + 4 * SineN
         For Cum1 = 1 To Myhouse.story
             If Nfps = 0 Then
                 If Cum1 > 1 Then
-                    STA = CuA(Cum1 * 6 - 6, 0) - CuA(Cum1 * 6 - 12, 0)
-                    STV = CuA(Cum1 * 6 - 5, 0) - CuA(Cum1 * 6 - 11, 0)
-                    STA2 = CuA(Cum1 * 6 - 1, 0) - CuA(Cum1 * 6 - 7, 0)
+                    STA = CuA((Cum1 - 1) * UnitDof, 0) - CuA((Cum1 - 2) * UnitDof, 0)
+                    STV = CuA((Cum1 - 1) * UnitDof + 1, 0) - CuA((Cum1 - 2) * UnitDof + 1, 0)
+                    STA2 = CuA((Cum1 - 1) * UnitDof + 5, 0) - CuA((Cum1 - 2) * UnitDof + 5, 0)
                 Else
                     STA = CuA(0, 0)
                     STV = CuA(1, 0)
@@ -2584,13 +2585,13 @@ Public Class Model21
                 End If
             Else
                 If Cum1 > 1 Then
-                    STA = CuA(Cum1 * 6, 0) - CuA(Cum1 * 6 - 6, 0)
-                    STV = CuA(Cum1 * 6 + 1, 0) - CuA(Cum1 * 6 - 5, 0)
-                    STA2 = CuA(Cum1 * 6 + 5, 0) - CuA(Cum1 * 6 - 1, 0)
+                    STA = CuA(Cum1 * UnitDof, 0) - CuA((Cum1 - 1) * UnitDof, 0)
+                    STV = CuA(Cum1 * UnitDof + 1, 0) - CuA((Cum1 - 1) * UnitDof + 1, 0)
+                    STA2 = CuA(Cum1 * UnitDof + 5, 0) - CuA((Cum1 - 1) * UnitDof + 5, 0)
                 Else
-                    STA = CuA(6, 0) - CuA(0, 0)
-                    STV = CuA(7, 0) - CuA(1, 0)
-                    STA2 = CuA(11, 0) - CuA(5, 0)
+                    STA = CuA(UnitDof, 0) - CuA(0, 0)
+                    STV = CuA(UnitDof + 1, 0) - CuA(1, 0)
+                    STA2 = CuA(UnitDof + 5, 0) - CuA(5, 0)
                 End If
             End If
 
@@ -2706,7 +2707,7 @@ Public Class Model21
             tempwallvel1(3, 0) * WallHeight / 2
 
             For Part = 1 To SineN
-                FPSvelY = FPSvelY + (tempwallvel1(5 + Part, 0) - tempwallvel1(5 + Part, 0) * Sin(Part * PI * y))
+                FPSvelY = FPSvelY + tempwallvel1(5 + Part, 0) * Sin(Part * PI * y)
             Next
 
             'Center of the layer rotational motion
@@ -2879,7 +2880,7 @@ Public Class Model21
 
         mystr1.WriteLine()
         ' Column 0 is the zero initial state and is skipped.
-        For a = 1 To RecLength - 1
+        For a = 1 To RecLength
             mystr1.Write(Format(TheTime(a), "e4") + "   ")
             For b = 1 To rstory
                 mystr1.Write(Format(GetRecordX(dof * (b - 1), a), "e6") + "  " + _
@@ -2902,7 +2903,7 @@ Public Class Model21
             mystr1.Write("Story" & a & "  Fx             Fy           Fz          Mx          My           Mz   ")
         Next a
         mystr1.WriteLine()
-        For a = 1 To RecLength - 1
+        For a = 1 To RecLength
             mystr1.Write(Format(TheTime(a), "e4") + "   ")
             For b = 1 To rstory
                 mystr1.Write(Format(GetRecordF(dof * (b - 1), a), "e6") + "  " + _
@@ -2937,7 +2938,7 @@ Public Class Model21
                 Next
             Next
             mystr1.WriteLine()
-            For a = 1 To RecLength - 1
+            For a = 1 To RecLength
                 mystr1.Write(Format(TheTime(a), "e4"))
                 For b = 1 To rstory
                     For i2 = 1 To 4 * SineN
@@ -3244,6 +3245,7 @@ Public Class Model21
         Dim I, J As Integer
         Dim nstory As Integer
         Dim ii As Integer
+        Dim RecLength As Integer
 
         nstory = StoryNumber()
         RecLength = RecordLength()
@@ -3355,9 +3357,10 @@ Public Class Model21
         Dim nstory As Integer
         Dim ii As Integer
         Dim ij As Integer
+        Dim RecLength As Integer
         nstory = StoryNumber()
         RecLength = RecordLength()
-        If VElement(0).GetNx < RecLength - 1 Then
+        If VElement.Length > 0 AndAlso VElement(0).GetNx < RecLength - 1 Then
             mystr2.WriteLine("the holdown elements history was not recorded during analysis")
             Exit Sub
         End If
@@ -3468,7 +3471,7 @@ Public Class Model21
         For I = 1 To Myhouse.story     ' Based on the story drift, maybe an awkward way
             Cstory = Myhouse.getwallHeight(I, 1)
             'Hystereses result 
-            absDx = Math.Max(GetGlobalMaxDX(((I - 1) * (6 + 4 * SineN))), GetGlobalMaxDX(((I - 1) * (6 + 4 * SineN)) + 1))
+            absDx = Math.Max(GetGlobalMaxDX(((I - 1) * (6 + 4 * SineN)) + If(Nfps > 0, 6 + 4 * SineN, 0)), GetGlobalMaxDX(((I - 1) * (6 + 4 * SineN)) + 1 + If(Nfps > 0, 6 + 4 * SineN, 0)))
             If absDx > Cstory * CollapseDrift Then
                 GetHouseDI = 1.0
             End If
