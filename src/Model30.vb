@@ -1283,8 +1283,8 @@ Public Class Model30
                     MaxDx(kk, 0) = Max(MaxDx(kk, 0), CurrentX(kk, 0) - CurrentX(kk - (6 + Nwstack), 0))
                     MinDx(kk, 0) = Min(MinDx(kk, 0), CurrentX(kk, 0) - CurrentX(kk - (6 + Nwstack), 0))
                 End If
-                MaxF(kk, 0) = Max(MaxF(kk, 0), CurrentRF(kk, 0))
-                MinF(kk, 0) = Min(MinF(kk, 0), CurrentRF(kk, 0))
+                MaxF(kk, 0) = Max(MaxF(kk, 0), CurrentStF(kk, 0))
+                MinF(kk, 0) = Min(MinF(kk, 0), CurrentStF(kk, 0))
                 MaxV(kk, 0) = Max(MaxV(kk, 0), CurrentV(kk, 0))
                 MinV(kk, 0) = Min(MinV(kk, 0), CurrentV(kk, 0))
                 MaxA(kk, 0) = Max(CurrentA(kk, 0), MaxA(kk, 0))
@@ -1780,7 +1780,7 @@ Public Class Model30
             mystr1.Write("Story" + CStr(ss) + "   X             Y          Z           Alpha           Beta            Theta   ")
         Next
         mystr1.WriteLine()
-        For ll = 1 To RecLength - 1
+        For ll = 1 To RecLength
             mystr1.Write(Format(TheTime(ll), "e4") + "   ")
             For ss = 1 To StoryNum
                 mystr1.Write(Format(GetRecordX(kp * (ss - 1), ll), "e6") + "  " + Format(GetRecordX(kp * (ss - 1) + 1, ll), "e6") + _
@@ -1801,7 +1801,7 @@ Public Class Model30
             mystr1.Write("Story" + CStr(ss) + "  Fx             Fy           Fz          Mx          My           Mz   ")
         Next
         mystr1.WriteLine()
-        For ll = 1 To RecLength - 1
+        For ll = 1 To RecLength
             mystr1.Write(Format(TheTime(ll), "e4") + "   ")
             For ss = 1 To StoryNum
                 mystr1.Write(Format(GetRecordF(kp * (ss - 1), ll), "e6") + "  " + Format(GetRecordF(kp * (ss - 1) + 1, ll), "e6") + _
@@ -1825,7 +1825,7 @@ Public Class Model30
             Next
         Next
         mystr1.WriteLine()
-        For ll = 1 To RecLength - 1
+        For ll = 1 To RecLength
             mystr1.Write(Format(TheTime(ll), "e4") + "   ")
             For ss = 1 To StoryNum
                 For ww = 1 To Nwstack
@@ -2117,7 +2117,7 @@ Public Class Model30
 
         d = StoryNumber()
         'total record length
-        RecLength = RecordLength
+        Dim RecLength As Integer = RecordLength
 
         ' Element(0) stands for all walls: if its history is shorter than the run, no histories
         ' were kept.
@@ -2216,9 +2216,9 @@ Public Class Model30
 
         d = StoryNumber()
         'total record length
-        RecLength = RecordLength
+        Dim RecLength As Integer = RecordLength
 
-        If VElement(0).GetNx < RecLength - 1 Then
+        If VElement.Length > 0 AndAlso VElement(0).GetNx < RecLength - 1 Then
             mystr2.WriteLine("the Holdown elements history was not recorded during analysis")
             Exit Sub
         End If
@@ -2318,7 +2318,7 @@ Public Class Model30
 
         For value1 = 1 To Myhouse.story
             he = Myhouse.getwallHeight(value1, 1)
-            ddx = Max(GetGlobalMaxDX((value1 - 1) * 6), GetGlobalMaxDX((value1 - 1) * 6 + 1))
+            ddx = Max(GetGlobalMaxDX((value1 - 1) * (6 + Nwstack) + If(Nfps > 0, 6 + Nwstack, 0)), GetGlobalMaxDX((value1 - 1) * (6 + Nwstack) + 1 + If(Nfps > 0, 6 + Nwstack, 0)))
             If ddx > he * CollapseDrift Then ot = 1
         Next
         If ot > 1 Then ot = 1
