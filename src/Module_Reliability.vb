@@ -218,10 +218,12 @@ Module Module_Reliability
                 Next
                 ' mui is the log variance stdLn^2, not a mean.
                 mui = Math.Log(1 + (Stdij(j) / Muij(i)) ^ 2)
-                ' Lognormal likelihood of all N points: (2*pi*var)^(-N/2) times the product of
-                ' 1/x, which is exp(-sumi), times the Gaussian term in log space. The uniform
-                ' prior is a constant and cancels in the normalization below.
-                postPara(i, j) = (2 * Math.PI * mui) ^ (-N / 2) * Math.Exp(-sumi) * Math.Exp(-Deni / 2 / mui)
+                ' Lognormal likelihood of all N points up to constant factors: (2*pi*var)^(-N/2)
+                ' times the Gaussian term in log space. The product of 1/x, which is exp(-sumi),
+                ' and the uniform prior are constants and cancel in the normalization below.
+                postPara(i, j) = (2 * Math.PI * mui) ^ (-N / 2) * Math.Exp(-Deni / 2 / mui)
+                ' A node with zero log variance gives a NaN value and counts as zero.
+                If Single.IsNaN(postPara(i, j)) Then postPara(i, j) = 0
             Next
         Next
         '==========================================================================================
