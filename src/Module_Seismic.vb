@@ -51,7 +51,7 @@ Module Module_Seismic
 
         '求解Pga ------------------ Start
         N_Sub = 10
-        If dt > 0.1 Then N_Sub = dt * 10
+        If dt > 0.1 Then N_Sub = dt * 100
         Pga = 0
         For I = 0 To JJ
             Pga = Math.Max(Pga, Math.Abs(InpA(I)))
@@ -73,7 +73,7 @@ Module Module_Seismic
         '文章表述中的SA_Ref作为β设计谱中Sa的Sa_Ref，转化成PGA_Ref
         SaToPga = Pga * Sa / RespMaxAcc
 
-        If IsNumeric(SaToPga) = False Then
+        If Single.IsNaN(SaToPga) OrElse Single.IsInfinity(SaToPga) Then
             SaToPga = Pga
         End If
 
@@ -130,7 +130,7 @@ Module Module_Seismic
         '文章表述中的SA_Ref作为β设计谱中Sa的Sa_Ref，转化成PGA_Ref
         SaToPgaDebug = Pga * Sa / RespMaxAcc
 
-        If IsNumeric(SaToPgaDebug) = False Then
+        If Single.IsNaN(SaToPgaDebug) OrElse Single.IsInfinity(SaToPgaDebug) Then
             SaToPgaDebug = Pga
         End If
 
@@ -179,7 +179,7 @@ Module Module_Seismic
 
         '求解Pga ------------------ Start
         N_Sub = 10
-        If dt > 0.1 Then N_Sub = dt * 10
+        If dt > 0.1 Then N_Sub = dt * 100
 
         Pga = 0
         For I = 0 To JJ
