@@ -158,11 +158,12 @@ Public Module Module_TextOperation
         End If
         startpoint = 0
         sepleng = 1
-        While (startpoint + sepleng < s.Length)
+        While (startpoint + sepleng <= s.Length)
             Dim TmpString As String
             TmpString = s.Substring(startpoint, sepleng)
             While IsNumeric(TmpString) = False And Not (TmpString = ".")
                 startpoint = startpoint + 1
+                If startpoint + sepleng > s.Length Then Return MyArray
                 TmpString = s.Substring(startpoint, sepleng)
                 If startpoint + sepleng = s.Length Then
                     If IsNumeric(TmpString) Then
@@ -174,7 +175,7 @@ Public Module Module_TextOperation
             End While
             While IsNumeric(TmpString) Or TmpString = "."
                 sepleng = sepleng + 1
-                If startpoint + sepleng = s.Length Then
+                If startpoint + sepleng > s.Length Then
                     If IsNumeric(TmpString) Then
                         ReDim Preserve MyArray(TempCount)
                         MyArray(TempCount) = CSng(TmpString)
