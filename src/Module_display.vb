@@ -20,9 +20,9 @@ Public Module Module_Display
         End If
         ' colstart is the pixel column of x = 0, where the vertical axis is drawn.
         colstart = -XL * colscale
-        ' rowstart is the pixel row of y = 0, and |YT| maps to row 0. YB does not enter it.
+        ' rowstart is the pixel row of y = 0, and YT maps to row 0. YB does not enter it.
         ' Example: hgt 100, YT 5, YB -5 gives rowscale -10 and rowstart 50.
-        rowstart = -Math.Abs(YT) * rowscale
+        rowstart = -YT * rowscale
         ' The shorter of x and y sets how many points are plotted.
         n = Math.Min(UBound(x), UBound(y))
         ReDim pntx(n), pnty(n)
@@ -46,8 +46,13 @@ Public Module Module_Display
         mygraphics.DrawString(Format(XR, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(YT, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(YB, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
+        Dim oldImg As Image = picbox.Image
         picbox.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         mygraphics.Dispose()
+        mypen1.Dispose()
+        mybrush.Dispose()
+        myFont.Dispose()
     End Sub
     ''' <summary>
     ''' Each y(a) must be at least as long as x(a), and mypen needs one pen per series.
@@ -78,6 +83,8 @@ Public Module Module_Display
         xmin = xmin * 1.05
         ymax = ymax * 1.05
         ymin = ymin * 1.05
+        If xmax = xmin Then xmax = xmax + 1 : xmin = xmin - 1
+        If ymax = ymin Then ymax = ymax + 1 : ymin = ymin - 1
         wid = picbox.Width
         hgt = picbox.Height
         colscale = wid / (xmax - xmin)
@@ -105,6 +112,9 @@ Public Module Module_Display
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
         picbox.Image = img
         mygraphics.Dispose()
+        mypen1.Dispose()
+        mybrush.Dispose()
+        myFont.Dispose()
     End Sub
     Public Sub lpClear(ByRef picbox As PictureBox)
         Dim wid, hgt As Integer
@@ -283,5 +293,8 @@ Public Module Module_Display
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
         picbox.Image = img
         mygraphics.Dispose()
+        mypen1.Dispose()
+        mybrush.Dispose()
+        myFont.Dispose()
     End Sub
 End Module
