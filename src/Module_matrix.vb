@@ -410,12 +410,14 @@ Module Module_matrix
             ' A zero pivot is swapped with the first row at or below it that is nonzero in column
             ' j.
             If m(j, j) = 0 Then
+                Temp = -1
                 For id = j To rows
                     If m(id, j) <> 0 Then
                         Temp = id
                         Exit For
                     End If
                 Next
+                If Temp < 0 Then GoTo litErr
                 For i = j To rows * 2 + 1
                     Tmp = m(j, i)
                     m(j, i) = m(Temp, i)
@@ -508,6 +510,7 @@ litErr:
                 a1(i, i) = 1
                 For j = 0 To n
                     c(i, j) = a(i, j)
+                    d(i, j) = a(i, j)
                 Next j
             Next i
             ' Runs at most 101 rotations (count 0 to 100 pass the test), or until the off-diagonal
@@ -527,6 +530,7 @@ litErr:
                         End If
                     Next j
                 Next i
+                If m = 0 Then Exit While
                 '  using default n x n size
 
                 'Determinig phi,cosphi, sinphi
@@ -593,13 +597,13 @@ litErr:
 
             End While
 
-            ' The output is (n+2) x (n+1). Row 0 holds the diagonal of d, and row i+1 holds column
+            ' The output is (n+2) x (n+1). Row 0 holds the diagonal of d, and row i+1 holds row
             ' i of a1.
             Dim out(n + 1, n) As Single
             For i = 0 To n
                 out(0, i) = d(i, i)   'diagonal , is eigvalue
                 For j = 0 To n
-                    out(i + 1, j) = a1(j, i)                 'eigen vector with order columne
+                    out(i + 1, j) = a1(i, j)                 'eigen vector with order columne
                 Next
             Next
             EigJacobi = out
