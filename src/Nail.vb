@@ -167,8 +167,8 @@ Public Class Nail
         End If
 
         ' compute the local deformation
-        Dx = (SprLengthCurrent - SprLengthPast) * SprDirXCurrent
-        Dy = (SprLengthCurrent - SprLengthPast) * SprDirYCurrent
+        Dx = SprLengthCurrent * SprDirXCurrent - SprLengthPast * SprDirXPast
+        Dy = SprLengthCurrent * SprDirYCurrent - SprLengthPast * SprDirYPast
 
         ' compute the local coordinate, the real locaoation
         Dim Xx, Xy As Single
@@ -330,6 +330,7 @@ Public Class Nail
         Forcemax = ArrayAbsMax(SprForcex)
         Dim mypen As Pen = New System.Drawing.Pen(System.Drawing.Color.White)
         If Dispmax > 0 And Forcemax > 0 Then LpPlot(pbox, mypen, SprDispx, SprForcex, -Dispmax * 1.1, Dispmax * 1.1, -Forcemax * 1.1, Forcemax * 1.1)
+        mypen.Dispose()
     End Sub
     Public Sub PlotNailHysY(ByRef pbox As PictureBox)
         Dim Dispmax, Forcemax As Single
@@ -337,6 +338,7 @@ Public Class Nail
         Forcemax = ArrayAbsMax(SprForcey)
         Dim mypen As Pen = New System.Drawing.Pen(System.Drawing.Color.White)
         If Dispmax > 0 And Forcemax > 0 Then LpPlot(pbox, mypen, SprDispy, SprForcey, -Dispmax * 1.1, Dispmax * 1.1, -Forcemax * 1.1, Forcemax * 1.1)
+        mypen.Dispose()
     End Sub
     Public Sub New()
     End Sub
