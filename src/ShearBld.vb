@@ -312,7 +312,7 @@ Public Class ShearBld
                         xuu = Xua(2) : dispmax = Xudij(2)
                         flag = True
                     Else
-                        xuu = Xua(n)
+                        xuu = Xua(n) : dispmax = Xudij(n)
                         lab1.Text = cnt & ": Current Xu=" & xuu & " disp=" & Xudij(n)
                         lab1.Refresh()
                     End If
@@ -372,9 +372,9 @@ Public Class ShearBld
                         Return myPara
                     End If
                 End If
-                Dim f0 As Single
-                ' The widening leaves a gap of at least 50% (doubling) or 80% (dividing by 5) of
-                ' maxfy, so at least one midpoint is tried and f0 is set.
+                Dim f0 As Single = maxfy
+                ' When the widening runs, it leaves a gap of at least 50% (doubling) or 80% (dividing
+                ' by 5) of maxfy, so at least one midpoint is tried; otherwise f0 keeps the starting F0.
                 Do While (maxfy - minfy) / maxfy > 0.05
                     f0 = (maxfy + minfy) / 2
                     myPara(1) = f0
