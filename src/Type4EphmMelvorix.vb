@@ -941,7 +941,7 @@ Friend Class Type4EphmMelvorix
 						myF1 = -Me.Path1(-x, k0, F0, r1, xu, r2, xu1, p1, Fur)
 						tempstat = 4
 					Else
-						myF1 = -Funct(-x, 0, -tempF1, tempr4 * k0, -tempTxn, -tempTyn)
+						myF1 = -Funct(-x, 0, tempF1, tempr4 * k0, -tempTxn, -tempTyn)
 						tempstat = 5
 					End If
 			End Select
