@@ -380,6 +380,7 @@ Partial Public Class FrmSingleEq
             PubSpace.CurrentPath = PubSpace.CurrentPath & "\"
         End If
         flnm = PubSpace.CurrentPath & Me.TextBoxHysout.Text
+        Dim fileExisted As Boolean = System.IO.File.Exists(flnm)
 
 
         idstory = ComboBoxStoryH.SelectedIndex
@@ -433,8 +434,8 @@ Partial Public Class FrmSingleEq
                 Exit Sub
 
         End Select
-        ' The message wording depends only on whether the file exists at this point.
-        If System.IO.File.Exists(flnm) Then
+        ' The message wording depends only on whether the file existed before writing.
+        If fileExisted Then
             MessageBox.Show("Current Hysteresis data append to:" & vbCrLf & flnm)
         Else
             MessageBox.Show("Current Hysteresis data saved to:" & vbCrLf & flnm)
