@@ -349,6 +349,7 @@ Partial Public Class FrmIDA
             ' completion message is never shown.
             Case Else
                 MessageBox.Show("No model detected!", "error")
+                fileNum.Close()
                 Return
         End Select
         fileNum.WriteLine()
