@@ -1016,8 +1016,12 @@ Public Class house
             Next n
         End If
 
+        Dim oldImage As Image = picBox.Image
         picBox.Image = b
         g.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
+        axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
     End Sub
     Public Sub PlotWall(ByVal st As Integer, ByVal wall As Integer, ByRef picBox As PictureBox)
@@ -1161,8 +1165,12 @@ Public Class house
         g.DrawLine(axispen, 0, e, w, e)
         g.DrawLine(axispen, d, 0, d, h)
 
+        Dim oldImage As Image = picBox.Image
         picBox.Image = b
         g.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
+        axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
     End Sub
     Public Sub PlotHold(ByVal st As Integer, ByVal wall As Integer, ByRef picBox As PictureBox)
@@ -1276,8 +1284,12 @@ Public Class house
             Next n
         End If
 
+        Dim oldImage As Image = picBox.Image
         picBox.Image = b
         g.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
+        axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
     End Sub
     ''' <summary>
@@ -1376,9 +1388,9 @@ Public Class house
         '--Plot 3D moving arc
 
         Dim px, py As Single
-        ' FPSlx and FPSly exist only when the file had an FPS block. That is the only case in
-        ' which FPSNo is positive.
-        If FPSNo > 0 Then
+        ' FPSlx and FPSly exist only when the file's FPS block was read. FPSNo can be positive
+        ' without them when the file ended before that block.
+        If FPSNo > 0 AndAlso FPSlx IsNot Nothing AndAlso FPSly IsNot Nothing Then
             For n = 1 To FPSNo
                 px = FPSlx(n - 1)
                 py = FPSly(n - 1)
@@ -1393,8 +1405,12 @@ Public Class house
             Next n
         End If
 
+        Dim oldImage As Image = picBox.Image
         picBox.Image = b
         g.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
+        axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
     End Sub
     Public Property Enable6DOF() As Boolean
         Get
@@ -1556,6 +1572,7 @@ Public Class house
     Public Function LoadfromSap(ByVal fname As String) As Boolean
         Dim Dreader As System.IO.StreamReader
         Dreader = New System.IO.StreamReader(fname, False)
+        Try
         Dim ErrorInfo As Boolean = False
 
         Dim temp As String = Dreader.ReadLine()
@@ -2047,6 +2064,9 @@ Public Class house
         Dreader = Nothing
         Return True
 
+        Finally
+            If Dreader IsNot Nothing Then Dreader.Close()
+        End Try
     End Function
 
 
