@@ -169,7 +169,7 @@ Public Class Type5Memory
             If ax * CuX >= 0 Then 'same direction and avoid 0/0
                 CuK = ky
             Else
-                If PaX > 0 Then xmax = PaX Else xmin = PaX
+                If PaX > 0 Then xmax = PaX : fmax = PaF Else xmin = PaX : fmin = PaF
                 Path = 3
             End If
         End If
