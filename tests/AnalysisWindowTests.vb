@@ -40,4 +40,36 @@ Public Class AnalysisWindowTests
             Assert.True(f.RB_wall.Visible)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' A 6-DOF house without hold-downs writes every recorded step, its story forces and an
+    ''' empty hold-down history.
+    ''' </summary>
+    <Fact>
+    Public Sub EqExcitationOfASixDofHouseWritesEveryStepAndItsStoryForces()
+        LoadWorkSpace({LoadHouse("house2.sap")}, {})
+        Dim record As String = WriteRecord(300, 0.01F, Sine(0.3, 2), Sine(0.2, 3))
+        Using boxes As New MessageBoxes, f As New FrmSingleEq
+            f.Show()
+            f.ComboBoxStructure.SelectedIndex = 0
+            f.RB6dof.Checked = True
+            Click(f.Button1)
+            LoadRecordInto(f, record)
+            Click(f.ButtonAnalysis)
+            f.CheckBoxOutGlobal.Checked = True
+            f.CheckBoxOutHoldown.Checked = True
+            f.TextBoxModelName.Text = "run6"
+            Click(f.ButtonToFile)
+            Dim model As Model20 = GetField(f, "myModel0")
+            Dim last As Integer = model.RecordLength - 1
+            Dim storyForce As Single = 0
+            For i As Integer = 0 To last
+                storyForce = Math.Max(storyForce, Math.Abs(model.GetRecordF(0, i)))
+            Next
+            Assert.True(storyForce > 0)
+            Assert.Equal(storyForce, model.GetGlobalMaxF(0))
+            Assert.Contains(Format(model.GetRecordX(0, last), "e6"), File.ReadAllText(PubSpace.CurrentPath & "run6.Glo"))
+            Assert.True(File.Exists(PubSpace.CurrentPath & "run6.hld"))
+        End Using
+    End Sub
 End Class
