@@ -1,3 +1,0 @@
-Partial Public Class FrmMIDA
-	Inherits System.Windows.Forms.Form
-End Class
