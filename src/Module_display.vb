@@ -110,7 +110,9 @@ Public Module Module_Display
         mygraphics.DrawString(Format(xmax, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(ymax, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
+        Dim oldImg As Image = picbox.Image
         picbox.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
@@ -195,8 +197,13 @@ Public Module Module_Display
             ' point.
             mygraphics.DrawEllipse(mypen, pntx(a), pnty(a), DotSize, DotSize)
         Next
+        Dim oldImg As Image = picbox.Image
         picbox.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         mygraphics.Dispose()
+        mypen1.Dispose()
+        mybrush.Dispose()
+        myFont.Dispose()
     End Sub
 
     ''' <summary>
@@ -291,7 +298,9 @@ Public Module Module_Display
         mygraphics.DrawString(Format(xmax, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(ymax, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
+        Dim oldImg As Image = picbox.Image
         picbox.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
