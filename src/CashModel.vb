@@ -304,9 +304,7 @@ Public Class CashModel
             myDeviceContext.DrawEllipse(myRedPen, high_x1, high_y1, 5, 5)
         End If
         ' The bitmap stays referenced by the PictureBox; the previous image, the Graphics and the pens are released here.
-        Dim oldImage As Image = picbox.Image
-        picbox.Image = OffscreenBitmap
-        If oldImage IsNot Nothing Then oldImage.Dispose()
+        ReplaceImage(picbox, OffscreenBitmap)
         myDeviceContext.Dispose()
         myBlackPen.Dispose()
         myRedPen.Dispose()

@@ -426,9 +426,7 @@ Partial Public Class FrmStory
             gs1.DrawLine(Bpen1, CentreX, 0, CentreX, PicH)
             ' The Graphics object is disposed after drawing, while the bitmap stays in use as the
             ' picture box image.
-            Dim OldImage As Image = Me.PicBox.Image
-            Me.PicBox.Image = bm1
-            If OldImage IsNot Nothing Then OldImage.Dispose()
+            ReplaceImage(Me.PicBox, bm1)
             gs1.Dispose()
             pen2.Dispose()
             Rpen.Dispose()

@@ -46,9 +46,7 @@ Public Module Module_Display
         mygraphics.DrawString(Format(XR, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(YT, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(YB, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
-        Dim oldImg As Image = picbox.Image
-        picbox.Image = img
-        If oldImg IsNot Nothing Then oldImg.Dispose()
+        ReplaceImage(picbox, img)
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
@@ -110,9 +108,7 @@ Public Module Module_Display
         mygraphics.DrawString(Format(xmax, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(ymax, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
-        Dim oldImg As Image = picbox.Image
-        picbox.Image = img
-        If oldImg IsNot Nothing Then oldImg.Dispose()
+        ReplaceImage(picbox, img)
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
@@ -197,9 +193,7 @@ Public Module Module_Display
             ' point.
             mygraphics.DrawEllipse(mypen, pntx(a), pnty(a), DotSize, DotSize)
         Next
-        Dim oldImg As Image = picbox.Image
-        picbox.Image = img
-        If oldImg IsNot Nothing Then oldImg.Dispose()
+        ReplaceImage(picbox, img)
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
@@ -298,12 +292,18 @@ Public Module Module_Display
         mygraphics.DrawString(Format(xmax, "e2"), myFont, mybrush, wid - 55, rowstart - 12)
         mygraphics.DrawString(Format(ymax, "e2"), myFont, mybrush, colstart + 1, 0)
         mygraphics.DrawString(Format(ymin, "e2"), myFont, mybrush, colstart + 1, hgt - 12)
-        Dim oldImg As Image = picbox.Image
-        picbox.Image = img
-        If oldImg IsNot Nothing Then oldImg.Dispose()
+        ReplaceImage(picbox, img)
         mygraphics.Dispose()
         mypen1.Dispose()
         mybrush.Dispose()
         myFont.Dispose()
+    End Sub
+    ''' <summary>
+    ''' Shows img in the box and releases the image it replaces.
+    ''' </summary>
+    Public Sub ReplaceImage(ByVal picbox As PictureBox, ByVal img As Image)
+        Dim oldImg As Image = picbox.Image
+        picbox.Image = img
+        If oldImg IsNot Nothing Then oldImg.Dispose()
     End Sub
 End Module

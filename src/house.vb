@@ -1016,10 +1016,8 @@ Public Class house
             Next n
         End If
 
-        Dim oldImage As Image = picBox.Image
-        picBox.Image = b
+        ReplaceImage(picBox, b)
         g.Dispose()
-        If oldImage IsNot Nothing Then oldImage.Dispose()
         graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
         axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
@@ -1165,10 +1163,8 @@ Public Class house
         g.DrawLine(axispen, 0, e, w, e)
         g.DrawLine(axispen, d, 0, d, h)
 
-        Dim oldImage As Image = picBox.Image
-        picBox.Image = b
+        ReplaceImage(picBox, b)
         g.Dispose()
-        If oldImage IsNot Nothing Then oldImage.Dispose()
         graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
         axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
@@ -1284,10 +1280,8 @@ Public Class house
             Next n
         End If
 
-        Dim oldImage As Image = picBox.Image
-        picBox.Image = b
+        ReplaceImage(picBox, b)
         g.Dispose()
-        If oldImage IsNot Nothing Then oldImage.Dispose()
         graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
         axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
 
@@ -1405,10 +1399,8 @@ Public Class house
             Next n
         End If
 
-        Dim oldImage As Image = picBox.Image
-        picBox.Image = b
+        ReplaceImage(picBox, b)
         g.Dispose()
-        If oldImage IsNot Nothing Then oldImage.Dispose()
         graphpen.Dispose() : graphpen_red1.Dispose() : graphpen_red.Dispose() : graphpen_arc.Dispose()
         axispen.Dispose() : childf.Dispose() : bsh.Dispose() : graphpen_cross.Dispose()
     End Sub
