@@ -151,8 +151,8 @@ Public Class Form1
         Dim ret As String
 
         wbnail = ComboBox2.SelectedIndex + 1
-        ' Index 3 is "drywall", the third entry in ComboBox2. Only this branch looks up
-        ' parameters.
+        ' Index 3 is "drywall", the third entry in ComboBox2. The nails look their walls up in the
+        ' database.
         If wbnail = 3 Then
             wbh = CSng(TextBox1.Text)
             wbl = CSng(TextBox4.Text)
@@ -167,6 +167,7 @@ Public Class Form1
         wblen = ComboBox3.SelectedIndex + 1
         wbh = CSng(TextBox1.Text)
         wbl = CSng(TextBox4.Text)
+        parameter = myData.GetParameter(1, wbnail, wblen, HeightID(wbl), wbh * 12)
         ret = ""
         For i = 0 To UBound(parameter)
             ret &= Format(parameter(i), "e3") & "  "
@@ -221,10 +222,12 @@ Public Class Form1
                 wbh = walldata(2)
                 ' When a line has only three fields, wbl keeps the value from the previous line.
                 If UBound(walldata) > 2 Then wbl = walldata(3)
-                ' Only a non-positive first field triggers the drywall lookup. Otherwise parameter
-                ' keeps its value from the previous line.
+                ' A non-positive first field is drywall. Otherwise the line is nail, pattern, length
+                ' and height of a nailed wall.
                 If wblen <= 0 Then
                     parameter = myData.GetDWBparameter(wbh, wbl)
+                Else
+                    parameter = myData.GetParameter(1, wblen, wbpat, HeightID(wbl), wbh * 12)
                 End If
                 'write to file
                 fileoutput.Write(ret & " ")
@@ -428,6 +431,17 @@ Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' The database's 1-based ID of a wall height given in ft, or 0 when it holds no such height.
+    ''' </summary>
+    Private Function HeightID(ByVal h As Single) As Integer
+        Dim k As Integer
+        For k = 1 To myData.HeightNo
+            If myData.GetheightName(k - 1) = h & " (ft)" Then Return k
+        Next
+        Return 0
+    End Function
+
     Private Sub Button18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button18.Click
         'load data from file to database
         If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
@@ -450,7 +464,8 @@ Public Class Form1
         wbpat = ComboBox5.SelectedIndex + 1
 
         wbh = CSng(TextBox6.Text)
-
+        ' This database holds one nail type.
+        parameter = myData.GetParameter(1, 1, wbpat, wbht, wbh * 12)
         ret = ""
         For i = 0 To UBound(parameter)
             ret &= Format(parameter(i), "e3") & "  "
@@ -506,10 +521,12 @@ Public Class Form1
 
                 ' When a line has only three fields, wbl keeps the value from the previous line.
                 If UBound(walldata) > 2 Then wbl = walldata(3)
-                ' Only a non-positive first field triggers the lookup. Otherwise parameter keeps
-                ' its value from the previous line.
+                ' A non-positive first field is drywall. Otherwise the line is nail, pattern, length
+                ' and height of a nailed wall.
                 If wblen <= 0 Then
                     parameter = myData.GetDWBparameter(wbh, wbl)
+                Else
+                    parameter = myData.GetParameter(1, wblen, wbnail, HeightID(wbl), wbh * 12)
                 End If
 
                 'write to file
