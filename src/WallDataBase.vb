@@ -10,7 +10,7 @@ Public Class WallDataBase
     'array(Type, Nailsize, pattern, height, Length)
 
     Dim p(,) As Single
-    Dim Length() As Single
+    Dim Length() As Single = {2, 4, 8} 'base lengths (ft) of the three records
     Dim height() As Single
     Dim Nnail As Integer
     Dim Npattern As Integer
@@ -412,7 +412,7 @@ Public Class WallDataBase
     End Function
 
     Private Function GetIndex(ByVal tp As Integer, ByVal Nail As Integer, ByVal Pat As Integer, ByVal wh As Integer, ByVal LenID As Integer) As Integer
-        Return 0
+        Return BaseLocate(1, Nail, Pat, wh, LenID) - 1
     End Function
 
     ''' <summary>
