@@ -250,6 +250,11 @@ Public Class house
             ' Single division then yields Infinity or NaN rather than an exception.
             L = Get_DiaphragmXmax(st) - Get_DiaphragmXmin(st)
             ml = (Get_DiaphragmYmax(st) - Get_DiaphragmYmin(st))
+            ' The four blocks take the diaphragm stiffnesses in the order the models assemble them.
+            A24 = Get_DiaphragmEIYx(st)
+            A13 = Get_DiaphragmEIXy(st)
+            A12 = Get_DiaphragmEIZx(st)
+            A34 = Get_DiaphragmEIZy(st)
             ReDim Stiffness(4 * SineN - 1, 4 * SineN - 1)
             Dim p, Q As Integer
             With Me
