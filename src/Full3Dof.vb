@@ -1127,7 +1127,7 @@ Friend Class Full3Dof
                     Element(nwall).UpdateA(ALX(0) - (ALX(2) * tmpWcoy(Blst - 1) - ALY(2) * TmpdWcy(Blst - 1)))
                 Else
                     'in Y direction
-                    Element(nwall).UpdateA(ALX(1) - (ALX(2) * TmpWcox(Blst - 1) - ALY(2) * TmpdWcx(Blst - 1)))
+                    Element(nwall).UpdateA(ALX(1) + (ALX(2) * TmpWcox(Blst - 1) - ALY(2) * TmpdWcx(Blst - 1)))
                 End If
                 kout = Element(nwall).CurrentK
                 Element(nwall).UpdateK(kout)
@@ -2121,11 +2121,17 @@ Friend Class Full3Dof
 
         Next
 
+        ' Extends TheTime to the new history length with Dta spacing, as AnalysisNB does.
+        Dim kend As Integer = UBound(TheTime)
+        ReDim Preserve TheTime(totalN)
+        For ks = kend + 1 To totalN
+            TheTime(ks) = TheTime(ks - 1) + Dta
+        Next
     End Sub
 
     ''' <summary>
     ''' Restores the parameters of walls whose mass in Rinfo is above -0.5; walls with negative
-    ''' masses are left as they are. It then zeroes the state and the maxima, and shrinks the
+    ''' masses are left as they are. It then zeroes the state and the maxima, and shrinks the time,
     ''' displacement, velocity and acceleration histories to one column, as InitializeElement does.
     ''' Rinfo must have the same story and wall layout, because its story and wall numbers index
     ''' this model through IndexCompact.
@@ -2176,6 +2182,7 @@ Friend Class Full3Dof
             CurrentA(ii, 0) = 0
         Next
         totalN = 0
+        ReDim TheTime(CInt(totalN))
         ReDim HouseX(CInt(st * 3 - 1), totalN)
         ReDim HouseV(CInt(st * 3 - 1), totalN)
         ReDim HouseA(CInt(st * 3 - 1), totalN)
