@@ -73,8 +73,8 @@ Public Class LossStructure
     Public Function GetEfrag(ByVal id As Integer) As Integer
         Return CInt(ElementInfo(3, id))
     End Function
-    Public Function GetEDesc(ByVal id As Integer) As Integer
-        Return CInt(ElementDescription(id))
+    Public Function GetEDesc(ByVal id As Integer) As String
+        Return ElementDescription(id)
     End Function
 
     Public ReadOnly Property Enumber() As Integer
