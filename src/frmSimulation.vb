@@ -293,9 +293,10 @@ Public Class FrmSimulation
       If TextBox6.Text <> "" Then
          projectName = TextBox6.Text
       Else
-         projectName = Date.Now.ToShortTimeString
+         projectName = MakeFname(Date.Now.ToShortTimeString)
       End If
-      ' get intensity
+      ' get intensity; the SEC file's intensities stay for the long-term analysis
+      Dim Intensity() As Single
       Dim Nintensity As Integer = ListBoxPGA.Items.Count
       If Nintensity <= 0 Then
          MessageBox.Show("Must have Intensity values!", "No intensity input")
@@ -633,9 +634,8 @@ Public Class FrmSimulation
                Eqint(0) = CDFgridRnd(myEq.GetHazardI(), myEq.GetHazardProbility())
             End If
             If Eqint(0) >= 0.2 Then NfirstEQ -= 1
-            ' Interpolation is against Intensity, which Button1_Click fills from the SEC file and
-            ' Button6_Click overwrites from the list box; the modelP columns only line up with the
-            ' SEC values.
+            ' Interpolation is against Intensity, which Button1_Click fills from the SEC file
+            ' together with the modelP columns.
             tempmlp = interp1(Eqint(0), Intensity, modelP(1))
             AX = interp1(Eqint(0), Intensity, modelP(2))
             Xm = interp1(Eqint(0), Intensity, modelP(3))
@@ -664,8 +664,9 @@ Public Class FrmSimulation
                EqintRecord(Ieq) = Eqint(0)
                Ieq += 1
             End If
-            ' At or above HighI the loss is forced to maxloss, overriding both earlier steps.
-            If Eqint(0) >= HighI Or Eqint(0) > maxloss Then
+            ' At or above HighI the loss is forced to maxloss, overriding both earlier steps, and
+            ' no loss goes beyond maxloss.
+            If Eqint(0) >= HighI Or tempX > maxloss Then
                tempX = maxloss
             End If
             LongtermLoss(k) += tempX
@@ -678,7 +679,7 @@ Public Class FrmSimulation
       If TextBox7.Text <> "" Then
          projectName = TextBox7.Text
       Else
-         projectName = Date.Now.ToShortTimeString
+         projectName = MakeFname(Date.Now.ToShortTimeString)
       End If
       Dim myWriter As New StreamWriter(CurrentPath & projectName & ".LOS", False)
       Dim nn As Integer = 0

@@ -19,6 +19,14 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
+    ''' The one file with this extension written to CurrentPath (a folder, or under Mono a name
+    ''' prefix), from CurrentPath on.
+    ''' </summary>
+    Friend Function Written(ByVal extension As String) As String
+        Return (From n In Directory.GetFiles(Path.GetDirectoryName(PubSpace.CurrentPath)) Where n.StartsWith(PubSpace.CurrentPath) AndAlso n.EndsWith(extension) Select n.Substring(PubSpace.CurrentPath.Length)).Single()
+    End Function
+
+    ''' <summary>
     ''' Writes a record "t ax ay az" with n + 1 samples dt apart; accelerations in g.
     ''' </summary>
     Friend Function WriteRecord(ByVal n As Integer, ByVal dt As Single, ByVal ax As Func(Of Double, Double), ByVal ay As Func(Of Double, Double)) As String
