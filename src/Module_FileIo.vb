@@ -449,14 +449,16 @@ Public Module Module_FileIo
                 End While
             Case Else
                 MessageBox.Show("Earthquake input file error, please check!")
+                mystreamreader.Close()
                 Return Nothing
         End Select
+        mystreamreader.Close()
         Return eqdata
     End Function
     ''' <summary>
     ''' Scales columns 1 and 2 in place so that each column's largest absolute value becomes the
     ''' target. Example: X peak 0.25 with PgaX 0.4 multiplies every X value by 1.6. Columns 0 and 3
-    ''' to 6 are not touched.
+    ''' to 6 are not touched, nor is a column of zeros.
     ''' </summary>
     Public Sub ScaleEQ(ByRef tempEQ As Single(,), ByVal PgaX As Single, ByVal Pgay As Single)
         Dim i As Integer
@@ -470,8 +472,8 @@ Public Module Module_FileIo
             pgaMaxY = IIf(pgaMaxY > Math.Abs(tempEQ(2, i)), pgaMaxY, Math.Abs(tempEQ(2, i)))
         Next
         For i = 0 To NP
-            tempEQ(1, i) = tempEQ(1, i) * PgaX / pgaMaxX
-            tempEQ(2, i) = tempEQ(2, i) * Pgay / pgaMaxY
+            If pgaMaxX > 0 Then tempEQ(1, i) = tempEQ(1, i) * PgaX / pgaMaxX
+            If pgaMaxY > 0 Then tempEQ(2, i) = tempEQ(2, i) * Pgay / pgaMaxY
         Next
     End Sub
     ''' <summary>
@@ -518,10 +520,16 @@ Public Module Module_FileIo
         mystreamwriter = New StreamWriter(fname, False)
         success = False
         mystreamwriter.WriteLine(mytempHouse.story)
-        'save wall no
+        'save wall no, then the hold-down numbers and the FPS number when the house has them
         For i = 1 To mytempHouse.story
             mystreamwriter.Write(mytempHouse.get_WallNo(i) & " ")
         Next
+        If mytempHouse.Enable6DOF Then
+            For i = 1 To mytempHouse.story
+                mystreamwriter.Write(mytempHouse.get_HoldNo(i) & " ")
+            Next
+            If mytempHouse.FPSnumber > 0 Then mystreamwriter.Write(mytempHouse.FPSnumber)
+        End If
         mystreamwriter.WriteLine()
         'save mass
         For i = 1 To mytempHouse.story
@@ -667,6 +675,37 @@ Public Module Module_FileIo
             Next
             mystreamwriter.WriteLine()
         Next
+        'save hold-downs: x, y and the spring values
+        If mytempHouse.Enable6DOF Then
+            For i = 1 To mytempHouse.story
+                For j = 1 To mytempHouse.get_HoldNo(i)
+                    data = Format(mytempHouse.get_HoldLocX(i, j), "e4") & " " & Format(mytempHouse.get_HoldLocY(i, j), "e4")
+                    For Each value In mytempHouse.get_HoldK(i, j)
+                        data = data & " " & Format(value, "e4")
+                    Next
+                    mystreamwriter.WriteLine(data)
+                Next
+            Next
+        End If
+        'save FPS: mass factor, x, y and the parameters of each
+        If mytempHouse.FPSnumber > 0 Then
+            mystreamwriter.WriteLine(mytempHouse.FPSmassFactor)
+            data = ""
+            data2 = ""
+            For i = 1 To mytempHouse.FPSnumber
+                data = data & " " & Format(mytempHouse.getFPSlocx(i), "e4")
+                data2 = data2 & " " & Format(mytempHouse.getFPSlocy(i), "e4")
+            Next
+            mystreamwriter.WriteLine(data)
+            mystreamwriter.WriteLine(data2)
+            For i = 1 To mytempHouse.FPSnumber
+                data = ""
+                For Each value In mytempHouse.GetFPSp(i)
+                    data = data & " " & Format(value, "e4")
+                Next
+                mystreamwriter.WriteLine(data)
+            Next
+        End If
         mystreamwriter.Close()
         mystreamwriter = Nothing
         success = True

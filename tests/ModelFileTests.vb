@@ -19,6 +19,33 @@ Public Class ModelFileTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' A house with hold-downs and FPS isolators keeps both through a save and a load.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedHouseLoadsBackWithItsHoldDownsAndIsolators()
+        Dim h As house = LoadHouse("house2h.sap")
+        Dim fname As String = Path.GetTempFileName()
+        Assert.True(SaveHouseSap(fname, h))
+        Dim back As New house
+        Assert.True(back.LoadfromSap(fname))
+        Assert.True(back.Enable6DOF)
+        For st As Integer = 1 To 2
+            Assert.Equal(h.get_HoldNo(st), back.get_HoldNo(st))
+            For n As Integer = 1 To h.get_HoldNo(st)
+                Assert.Equal(h.get_HoldLocX(st, n), back.get_HoldLocX(st, n))
+                Assert.Equal(h.get_HoldLocY(st, n), back.get_HoldLocY(st, n))
+                Assert.Equal(h.get_HoldK(st, n), back.get_HoldK(st, n))
+            Next
+        Next
+        Assert.Equal(4, back.FPSnumber)
+        Assert.Equal(h.FPSmassFactor, back.FPSmassFactor)
+        For n As Integer = 1 To 4
+            Assert.Equal(h.getFPSlocx(n), back.getFPSlocx(n))
+            Assert.Equal(h.GetFPSp(n), back.GetFPSp(n))
+        Next
+    End Sub
+
     <Fact>
     Public Sub BuilderCreatesAHouseWhoseWallsAreNotYetDefined()
         Using f As New FrmModelBuilder
