@@ -19,11 +19,12 @@ Friend Module Helpers
     End Function
 
     ''' <summary>
-    ''' The one file with this extension written to CurrentPath (a folder, or under Mono a name
-    ''' prefix), from CurrentPath on.
+    ''' The name of the one file with this extension written to CurrentPath (a folder, or without
+    ''' MONO_IOMAP a name prefix).
     ''' </summary>
     Friend Function Written(ByVal extension As String) As String
-        Return (From n In Directory.GetFiles(Path.GetDirectoryName(PubSpace.CurrentPath)) Where n.StartsWith(PubSpace.CurrentPath) AndAlso n.EndsWith(extension) Select n.Substring(PubSpace.CurrentPath.Length)).Single()
+        Dim folder As String = PubSpace.CurrentPath.Replace("\", "/")
+        Return (From n In Directory.GetFiles(Path.GetDirectoryName(folder.TrimEnd("/"c)), "*" & extension, SearchOption.AllDirectories) Where n.Replace("\", "/").StartsWith(folder) Select n.Substring(folder.Length)).Single()
     End Function
 
     ''' <summary>

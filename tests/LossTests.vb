@@ -176,11 +176,13 @@ Public Class LossTests
     <Fact>
     Public Sub DebugWindowLooksNailedWallsUpInTheDatabase()
         LoadWorkSpace({}, {})
-        Dim walls As String = Path.GetTempFileName()
+        ' In a folder of their own: a file dialog that lists pictures can hang under Mono.
+        Dim walls As String = Path.Combine(Path.GetTempPath(), "sapwood-tests", Guid.NewGuid().ToString("N") & ".txt")
         File.WriteAllLines(walls, {"1", "1 1 4 8"})
         Dim expected As String = Format(1000.0!, "e3")
         Using boxes As New MessageBoxes, f As New Form1
             f.Show()
+            f.OpenFileDialog1.InitialDirectory = Path.GetDirectoryName(walls)
             boxes.FileName = DataFile("wall.bas")
             Click(f.Button4)
             f.ComboBox2.SelectedIndex = 0 : f.ComboBox3.SelectedIndex = 0
