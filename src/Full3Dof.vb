@@ -761,15 +761,20 @@ Friend Class Full3Dof
         Next
 
 
-        ' Extends TheTime to the new history length with Dta spacing. Example: 1000 old columns
-        ' and Dta = 0.01 give TheTime(1001) = TheTime(1000) + 0.01.
+        ExtendTime(Dta)
+
+    End Sub
+    ''' <summary>
+    ''' Extends TheTime to the new history length with Dta spacing. Example: 1000 old columns
+    ''' and Dta = 0.01 give TheTime(1001) = TheTime(1000) + 0.01.
+    ''' </summary>
+    Private Sub ExtendTime(ByVal Dta As Single)
         Dim kend As Integer = UBound(TheTime)
         Dim lastN As Integer = UBound(HouseX, 2)
         ReDim Preserve TheTime(CInt(lastN))
-        For ks = kend + 1 To lastN
+        For ks As Integer = kend + 1 To lastN
             TheTime(ks) = TheTime(ks - 1) + Dta
         Next
-
     End Sub
     ''' <summary>
     ''' Writes translations at the story reference point, without the centroid shift of OutputGlo.
@@ -2121,12 +2126,7 @@ Friend Class Full3Dof
 
         Next
 
-        ' Extends TheTime to the new history length with Dta spacing, as AnalysisNB does.
-        Dim kend As Integer = UBound(TheTime)
-        ReDim Preserve TheTime(totalN)
-        For ks = kend + 1 To totalN
-            TheTime(ks) = TheTime(ks - 1) + Dta
-        Next
+        ExtendTime(Dta)
     End Sub
 
     ''' <summary>
